@@ -1,0 +1,17 @@
+using Org.LLRP.LTK.LLRPV1.DataType;
+
+namespace Org.LLRP.LTK.LLRPV1.Impinj
+{
+/// <summary>
+/// gen_code_source::enumeration_source()
+/// </summary>
+public enum ENUM_ImpinjQTAccessRange : int
+{
+    /// <summary>
+    /// These values are the wire codes. 0 means unknown.
+    /// </summary>
+    Unknown = 0,
+    Normal_Range = 1,
+    Short_Range = 2,
+}
+}
