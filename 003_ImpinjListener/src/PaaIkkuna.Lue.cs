@@ -99,9 +99,11 @@ namespace ImpinjListener
 				case 3:
 					sokettiyhteys.Checked = true;
 					break;
-			}
 
-			vain_tagi.Checked = true;
+				default:
+					vain_tagi.Checked = true;
+					break;
+			}
 
 			nimea_tamaPC();
 

@@ -1,0 +1,143 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Reflection;
+using System.Text;
+using System.Windows.Forms;
+using ImpinjListener;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace CSharpTests
+{
+    /// <summary>Runs the ExTime stand-in (so that PaaIkkuna's start finds it) and hears what it is handed.</summary>
+    public sealed class ExTimeFixture : IDisposable
+    {
+        public static readonly string Root = FindRoot();
+        public readonly Process ExTime;
+        public readonly UdpClient Messages;
+
+        public ExTimeFixture()
+        {
+            // the ExTime stand-in is the process that the form finds by name; the messages
+            // PostMessage sends are heard here on a port of the test's own
+            Messages = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0));
+            Environment.SetEnvironmentVariable("EXTIME_PORT", ((IPEndPoint)Messages.Client.LocalEndPoint).Port.ToString());
+            ExTime = Process.Start(new ProcessStartInfo(Path.Combine(Root, "stubs/ExTime/bin/ExTime")) { UseShellExecute = false, RedirectStandardOutput = true, EnvironmentVariables = { ["EXTIME_PORT"] = "1" } });
+            Messages.Client.ReceiveTimeout = 2000;
+        }
+
+        public string Next() { var from = new IPEndPoint(IPAddress.Any, 0); return Encoding.ASCII.GetString(Messages.Receive(ref from)); }
+
+        public void Drain() { Messages.Client.ReceiveTimeout = 200; try { while (true) Next(); } catch (SocketException) { } Messages.Client.ReceiveTimeout = 2000; }
+
+        public void Dispose() { ExTime.Kill(); Messages.Close(); }
+
+        static string FindRoot()
+        {
+            var d = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+            while (!File.Exists(Path.Combine(d.FullName, "README.md"))) d = d.Parent;
+            return d.FullName;
+        }
+    }
+
+    public class ListenerTests : IClassFixture<ExTimeFixture>, IDisposable
+    {
+        readonly ExTimeFixture extime;
+        readonly string dir = Path.Combine(Path.GetTempPath(), "listener-" + Guid.NewGuid().ToString("N"));
+        readonly string oldDir = Environment.CurrentDirectory;
+
+        public ListenerTests(ExTimeFixture extime)
+        {
+            this.extime = extime;
+            Directory.CreateDirectory(dir);
+            Environment.CurrentDirectory = dir;
+        }
+
+        public void Dispose() { Environment.CurrentDirectory = oldDir; Directory.Delete(dir, true); }
+
+        static T Control<T>(Form f, string name) where T : Control => (T)f.Controls.Find(name, true).Single();
+
+        static object Call(object target, string name, params object[] args) =>
+            typeof(PaaIkkuna).GetMethod(name, BindingFlags.Instance | BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic)
+                .Invoke(target, args);
+
+        [Fact]
+        public void StartWithoutIniUsesDefaultsAndSendsTheClockToExTime()
+        {
+            extime.Drain();
+            using (var f = new PaaIkkuna())
+            {
+                Assert.Equal("192.168.1.100", Control<TextBox>(f, "ip_osoite").Text);
+                Assert.Equal("32", Control<TextBox>(f, "LISTANKOKO").Text);
+                Assert.Equal("5", Control<TextBox>(f, "AIKARAJA").Text);
+                Assert.True(Control<CheckBox>(f, "bitti_maski").Checked);
+                Assert.False(Control<CheckBox>(f, "koodaus_tapa").Checked);
+                Assert.True(Control<RadioButton>(f, "vain_tagi").Checked);
+            }
+            // E1/E2: ExTime found at the start gets the clock message, code 'I' in the upper word
+            string[] m = extime.Next().Split(' ');
+            Assert.Equal("32893", m[0]);
+            Assert.Equal((73u << 16).ToString(), m[1]);
+        }
+
+        [Fact]
+        public void SettingsWrittenOnExitAreReadAtTheNextStart()
+        {
+            File.WriteAllText("ImpinjListener.ini", "[Impinj]\nIP=10.1.2.3\nlistankoko=7\naikaraja=3\naikakanavat=ABCD\nrutiini=3\nmaskaus=0\ntulkinta=1\n");
+            using (var f = new PaaIkkuna())
+            {
+                Assert.Equal("10.1.2.3", Control<TextBox>(f, "ip_osoite").Text);
+                Assert.Equal("ABCD", Control<TextBox>(f, "aikakanavat").Text);
+                Assert.False(Control<CheckBox>(f, "bitti_maski").Checked);
+                Assert.True(Control<CheckBox>(f, "koodaus_tapa").Checked);
+                Assert.True(Control<RadioButton>(f, "sokettiyhteys").Checked);
+                Control<TextBox>(f, "ip_osoite").Text = "127.0.0.1";
+                Control<TextBox>(f, "LISTANKOKO").Text = "12";
+                Control<RadioButton>(f, "tagi_ja_aika").Checked = true;
+                Control<CheckBox>(f, "bitti_maski").Checked = true;
+                Call(f, "Poistu", f, EventArgs.Empty);
+            }
+            using (var f = new PaaIkkuna())
+            {
+                Assert.Equal("127.0.0.1", Control<TextBox>(f, "ip_osoite").Text);
+                Assert.Equal("12", Control<TextBox>(f, "LISTANKOKO").Text);
+                Assert.Equal("3", Control<TextBox>(f, "AIKARAJA").Text);
+                Assert.True(Control<RadioButton>(f, "tagi_ja_aika").Checked);
+                Assert.True(Control<CheckBox>(f, "bitti_maski").Checked);
+            }
+        }
+
+        [Fact]
+        public void TagNumbersDecodeAsBcdOrHex()
+        {
+            Assert.Equal(1204u, Call(null, "tagin_numero", "12A4"));
+            Assert.Equal(0x1F4A3u, Call(null, "tagin_numero_hexana", "0001F4A3"));
+            // only the last eight hex digits stay
+            Assert.Equal(0x89ABCDEFu, Call(null, "tagin_numero_hexana", "300001234567089ABCDEF"));
+        }
+
+        [Fact]
+        public void MemoryListDropsRepeatsWithinTheLimitAndReusesSlotsWhenFull()
+        {
+            typeof(PaaIkkuna).GetField("aikaraja", BindingFlags.Static | BindingFlags.NonPublic).SetValue(null, 5UL);
+            var kl = new PaaIkkuna.kiertolista(2);
+            Assert.False(kl.onko_tama(11, 1000));
+            Assert.True(kl.onko_tama(11, 4000));     // repeat within 5 s
+            Assert.True(kl.onko_tama(11, 9000));     // the window slides with the last read
+            Assert.False(kl.onko_tama(11, 14001));   // later than the limit: forwarded again
+            Assert.True(kl.onko_tama(0, 1));         // number 0 is never forwarded
+            Assert.False(kl.onko_tama(22, 14002));
+            Assert.False(kl.onko_tama(33, 14003));   // full: takes the oldest slot in turn
+            Assert.Equal(33u, kl.anna_numero(0));
+            Assert.True(kl.poista_tama(22));
+            Assert.False(kl.onko_tama(44, 14004));   // full: the emptied slot is reused
+            Assert.Equal(44u, kl.anna_numero(1));
+            Assert.False(kl.onko_tama(22, 14005));
+        }
+    }
+}
