@@ -139,5 +139,74 @@ namespace CSharpTests
             Assert.Equal(44u, kl.anna_numero(1));
             Assert.False(kl.onko_tama(22, 14005));
         }
+    
+        [Fact]
+        public void ReaderReadsAreForwardedUntilStop()
+        {
+            File.WriteAllText("ImpinjListener.ini", "[Impinj]\nIP=127.0.0.1\naikakanavat=ABCD\nrutiini=1\n");
+            File.WriteAllText("tags.txt", "000000000000000000000065 1\n0000000000000000000000C8 2\n000000000000000000000065 1\n00000000000000000000012C 3\n000000000000000000000190 4\n");
+            var reader = Process.Start(new ProcessStartInfo("mono", Path.Combine(ExTimeFixture.Root, "stubs/Reader/bin/Debug/net48/Reader.exe") + " tags.txt") { UseShellExecute = false, RedirectStandardOutput = true });
+            try
+            {
+                reader.StandardOutput.ReadLine();   // listening
+                using (var f = new PaaIkkuna())
+                {
+                    Call(f, "aseta_listan_koko", f, EventArgs.Empty);
+                    extime.Drain();
+                    OctaneSdkUseCases.Program.READER_HOSTNAME = Control<TextBox>(f, "ip_osoite").Text;
+                    OctaneSdkUseCases.Program.Lukijan_ohjelma();
+                    // mode 1: channel code of the antenna and the number; the repeat is dropped
+                    Assert.Equal("32894 65 101", extime.Next());
+                    Assert.Equal("32894 66 200", extime.Next());
+                    Assert.Equal("32894 67 300", extime.Next());
+                    OctaneSdkUseCases.Program.Lukijan_lopetus();
+                    Assert.Throws<SocketException>(() => extime.Next());
+                }
+            }
+            finally { reader.Kill(); }
+        }
+
+        [Fact]
+        public void TcpModeSendsMaskedBcdNumbersAndTheSelectedLine()
+        {
+            File.WriteAllText("ImpinjListener.ini", "[Impinj]\naikaraja=5\nrutiini=3\nmaskaus=0\ntulkinta=0\n");
+            using (var f = new PaaIkkuna())
+            {
+                f.Show();
+                var exTime = new TcpClient();
+                var connecting = new System.Threading.Thread(() => { while (!exTime.Connected) try { exTime.Connect("127.0.0.1", 1444); } catch (SocketException) { System.Threading.Thread.Sleep(100); } });
+                connecting.Start();
+                Call(f, "avaa_yhteys", f, EventArgs.Empty);
+                connecting.Join();
+                var lines = new StreamReader(exTime.GetStream());
+
+                Control<CheckBox>(f, "bitti_maski").Checked = true;
+                Control<CheckBox>(f, "koodaus_tapa").Checked = true;
+                Control<Button>(f, "button1").PerformClick();
+                Control<Button>(f, "tyhjaa").PerformClick();
+                ulong noon = (ulong)(new DateTime(2026, 12, 15, 12, 0, 0) - new DateTime(1970, 1, 1)).Ticks / 10;
+                foreach (ulong at in new[] { noon, noon + 4000000, noon + 6000000 })
+                {
+                    var report = new Impinj.OctaneSdk.TagReport();
+                    report.Tags.Add(new Impinj.OctaneSdk.Tag { Epc = new Impinj.OctaneSdk.TagData("000000000000000000123456"), LastSeenTime = new Impinj.OctaneSdk.ImpinjTimestamp { Utc = at } });
+                    PaaIkkuna.Luku_tapahtui(null, report);
+                }
+                // BCD 123456 masked to 16 bits; the read 4 s later is a repeat, the one 2 s after that too
+                Assert.Equal("IMP-57920; 43200000", lines.ReadLine());
+
+                var list = Control<ListBox>(f, "EX_LISTA");
+                Control<Button>(f, "TESTAA").PerformClick();
+                Assert.Equal("57920; 2 aika:12:00:00,000 6 sek", list.Items[0]);
+                list.SelectedIndex = 0;
+                Control<Button>(f, "laheta_rivi").PerformClick();
+                Assert.StartsWith("IMP-57920; ", lines.ReadLine());
+                list.SelectedIndex = 0;
+                Control<Button>(f, "poista_rivi").PerformClick();
+                Assert.Empty(list.Items);
+
+                Control<Button>(f, "suljeyhteys").PerformClick();
+                Assert.Null(lines.ReadLine());
+            }
+        }
     }
 }
