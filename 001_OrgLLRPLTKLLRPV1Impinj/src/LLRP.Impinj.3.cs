@@ -250,14 +250,14 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             fieldIndex = 1;
             object objSPCE = null;
             fieldLength = 16;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out objSPCE, (typeof(ushort)), fieldLength);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref objSPCE, (typeof(ushort)), fieldLength);
             new_param.OpSpecID = (ushort)objSPCE;
 
             if (cursor > length || cursor > end_pos) { throw new Exception("Input data is not a complete LLRP message"); }
             fieldIndex = 2;
             object objResult = null;
             fieldLength = 8;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out objResult, typeof(uint), fieldLength);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref objResult, typeof(uint), fieldLength);
             // Result is eight bits on the wire, read as a uint and cast to the enum, so any byte
             // value is accepted even if the enum has no member for it.
             new_param.Result = (ENUM_ImpinjEncodeDataResultType)(uint)objResult;

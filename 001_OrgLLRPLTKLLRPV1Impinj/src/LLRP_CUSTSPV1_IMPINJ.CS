@@ -237,7 +237,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 					int paramStartPos = cursor;
 		
 					ArrayList tempUnknownParameters = new ArrayList();
-					object Param;
+					object Param = null;
 			
 			
 					PARAM_ImpinjTransitionZone temp = new PARAM_ImpinjTransitionZone();
@@ -280,14 +280,14 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 					}
 
 					fieldLen = Util.DetermineFieldLength(ref bit_array, ref cursor);
-					Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out Param, typeof(UInt16Array), fieldLen);
+					Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref Param, typeof(UInt16Array), fieldLen);
 					temp.SectorIDs = (UInt16Array)Param;
 					if (cursor > length || cursor > lenFollowingTLVText)
 					{
 						throw (new Exception("Input data is not a complete LLRP message"));
 					}
 					fieldLen = 16;
-					Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out Param, typeof(UInt16), fieldLen);
+					Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref Param, typeof(UInt16), fieldLen);
 					temp.ZoneID = (UInt16)Param;
 			
 					while (cursor < lenFollowingTLVText)
@@ -662,7 +662,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 					int fieldLen = 0;
 					int paramStartPos = cursor;
 		
-					object Param;
+					object Param = null;
 					ArrayList tempUnknownParameters = new ArrayList();
 			
 					PARAM_ImpinjTISpec temp = new PARAM_ImpinjTISpec();
@@ -703,7 +703,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 						throw (new Exception("Input data is not a complete LLRP message"));
 					}
 					fieldLen = 16;
-					Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out Param, typeof(UInt16), fieldLen);
+					Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref Param, typeof(UInt16), fieldLen);
 					temp.MountingZoneID = (UInt16)Param;
 			
 

@@ -196,8 +196,8 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             // The cache ID is always consumed as a 32-bit unsigned value, whether or not it is
             // meaningful.
             int EncodeDataCacheID_len = 32;
-            object o_EncodeDataCacheID;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out o_EncodeDataCacheID, typeof(UInt32), EncodeDataCacheID_len);
+            object o_EncodeDataCacheID = null;
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref o_EncodeDataCacheID, typeof(UInt32), EncodeDataCacheID_len);
             msg_IMPINJ_ADD_ENCODE_DATA.EncodeDataCacheID = (UInt32)o_EncodeDataCacheID;
 
 

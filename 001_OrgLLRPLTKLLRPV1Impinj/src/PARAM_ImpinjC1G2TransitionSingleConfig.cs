@@ -42,7 +42,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         /// </summary>
         public PARAM_ImpinjC1G2TransitionSingleConfig()
         {
-            VendorIdentifier = 0x000065FA;
+            VendorIdentifier = 0x0000651A;
             ParameterSubtype = 0x0000061D;
         }
 
@@ -227,7 +227,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 return null;
             }
             int len = 0;
-            object obj;
+            object obj = null;
             ArrayList accumList = new ArrayList();
             var impinjC1G2TransitionSingleConfig = new PARAM_ImpinjC1G2TransitionSingleConfig();
             int decoded_type = 0;
@@ -269,7 +269,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 
             // Parameter Mode
             len = 16;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(UInt16), len);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(UInt16), len);
             impinjC1G2TransitionSingleConfig.ModeIndex = (UInt16)obj;
             // Parameter Filters
 

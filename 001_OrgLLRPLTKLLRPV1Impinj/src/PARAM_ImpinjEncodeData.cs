@@ -321,7 +321,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 return null;
             int val;
             int saveCursor, endCursor, start;
-            Object obj;
+            Object obj = null;
 
             Int32 len;
             saveCursor = cursor;
@@ -374,7 +374,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             // The 16-bit field before the EPC holds its element count, which for this bit array is
             // a number of bits. It is the same value the encoders write from EPC.Count.
             len = Util.DetermineFieldLength(ref bit_array, ref cursor);
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(LLRPBitArray), len);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(LLRPBitArray), len);
             temp_inst.EPC = (LLRPBitArray)obj;
 
             // Sub-parameters are read in the same fixed order the encoders write them. Reordering

@@ -236,7 +236,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
       {
          int seconds_length = 0;
          int paramStart = cursor;
-         object oVal;
+         object oVal = null;
 
          //Check that the message is long enough
          if (cursor >= length)
@@ -299,7 +299,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 
          int bitCount = 32;
 
-         Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out oVal, typeof(uint), bitCount);
+         Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref oVal, typeof(uint), bitCount);
 
          newParam.KillPassword = (uint) oVal;
 

@@ -266,7 +266,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
       {
          int seconds_length = 0;
          int paramStart = cursor;
-         object oVal;
+         object oVal = null;
 
          //Check that the message is long enough
          if (cursor >= length)
@@ -330,7 +330,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 
          int bitCount = 16;
 
-         Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out oVal, typeof(UInt16), bitCount);
+         Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref oVal, typeof(UInt16), bitCount);
 
          newParam.WordPointer =(UInt16) oVal;
 
@@ -346,7 +346,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
          
 
          // The count is in words; the converter is expected to read that many 16-bit elements.
-         Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out oVal, 
+         Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref oVal, 
                                     typeof(UInt16Array), bytecount
 
                                   );

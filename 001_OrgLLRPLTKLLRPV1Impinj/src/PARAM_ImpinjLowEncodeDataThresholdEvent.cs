@@ -311,20 +311,20 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             // Despite the name this is a bit count: 32 bits for the cache id, 16 each for
             // Threshold and Count.
             bytes_to_process = 32;
-            object o_EncodeDataCacheID;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out o_EncodeDataCacheID, typeof(UInt32), bytes_to_process);
+            object o_EncodeDataCacheID = null;
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref o_EncodeDataCacheID, typeof(UInt32), bytes_to_process);
             retval.EncodeDataCacheID = (UInt32) o_EncodeDataCacheID;
             if (cursor > length || cursor > end )
                 throw new Exception("Input data is not a complete LLRP message");
             bytes_to_process = 16;
-            object o_Threshold;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out o_Threshold, typeof(UInt16), bytes_to_process);
+            object o_Threshold = null;
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref o_Threshold, typeof(UInt16), bytes_to_process);
             retval.Threshold = (UInt16) o_Threshold;
             if (cursor > length || cursor > end )
                 throw new Exception("Input data is not a complete LLRP message");
             bytes_to_process = 16;
-            object o_Count;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out o_Count, typeof(UInt16), bytes_to_process);
+            object o_Count = null;
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref o_Count, typeof(UInt16), bytes_to_process);
             retval.Count = (UInt16) o_Count;
 
 			// decode the custom
@@ -368,11 +368,10 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             // must match the URI registered in FromXmlNode for round-tripping.
             result += string.Format("    xmlns:{0}=\"{1}\"\n", "Impinj", "http://developer.impinj.com/ltk/schema/encoding/xml/1.18");
 			result += "    xmlns:xsi=\"http://www.w3.org/2001/XMLSchema-instance\"\n";
-			// The closing ">" of the start tag is appended to the schemaLocation argument, so the
-			// attribute list ends here.
+			// The closing ">" of the start tag follows the schemaLocation attribute.
 			result += string.Format("    xsi:schemaLocation=\"{0} {1}\"",
 				"http://developer.impinj.com/ltk/schema/encoding/xml/1.18",
-				"http://developer.impinj.com/ltk/schema/encoding/xml/1.18/impinj.xsd" +  "\r\n" + ">");
+				"http://developer.impinj.com/ltk/schema/encoding/xml/1.18/impinj.xsd") +  "\r\n" + ">";
 			result += "\r\n";
 			result += "  <Impinj:EncodeDataCacheID>" + Util.ConvertValueTypeToString(this.EncodeDataCacheID, "u32", "") + "</Impinj:EncodeDataCacheID>";
 			result += "\r\n";

@@ -417,7 +417,7 @@ public class PARAM_ImpinjTransitionSingleConfidence : PARAM_Custom
     // 16
     ///////////////////////////////////
     len = 16;
-    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out decodedObj,
+    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref decodedObj,
                                      typeof(UInt16), len);
     t_PARAM_ImpinjTransitionSingleConfidence.ReadCount =
                           (UInt16) decodedObj;
@@ -438,7 +438,7 @@ public class PARAM_ImpinjTransitionSingleConfidence : PARAM_Custom
     // DetermineFieldLength reads the 16-bit element count; the array is then decoded with that
     // many 32-bit values.
     Util.ConvertBitArrayToObj(ref bit_array, ref cursor,
-                              out decodedObj,
+                              ref decodedObj,
             typeof(UInt32Array), len);
     t_PARAM_ImpinjTransitionSingleConfidence.ConfidenceData =
       (UInt32Array) decodedObj;

@@ -203,7 +203,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 		int len = 0; int byteCount = 0;
       int old_cursor = cursor;                                      // Localize the value of the type field
       ArrayList errors = new ArrayList();
-	  object obj;
+	  object obj = null;
       ////////////////////
       // Setup instance //
       ////////////////////
@@ -260,7 +260,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
           // the tag age, then the update interval.
           byteCount = (int)16/8;
           len = (int)(byteCount*8);
-          Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(UInt16), len);
+          Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(UInt16), len);
           param_inst.TagAgeIntervalSeconds = (UInt16)obj;
         }
         else
@@ -271,7 +271,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         {
           byteCount = (int)16/8;
           len = (int)(byteCount*8);
-          Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(UInt16), len);
+          Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(UInt16), len);
           param_inst.UpdateIntervalSeconds = (UInt16)obj;
         }
         else

@@ -450,7 +450,7 @@ public class PARAM_ImpinjTransitionSingleReportData : PARAM_Custom
     // 64
     ///////////////////////////////////
     len = 64;
-    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out decodedObj,
+    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref decodedObj,
                                      typeof(UInt64), len);
     t_PARAM_ImpinjTransitionSingleReportData.LastSeenTimestampUTC =
                           (UInt64) decodedObj;
@@ -468,7 +468,7 @@ public class PARAM_ImpinjTransitionSingleReportData : PARAM_Custom
     // 8
     ///////////////////////////////////
     len = 8;
-    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out decodedObj,
+    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref decodedObj,
                                      typeof(Byte), len);
     t_PARAM_ImpinjTransitionSingleReportData.SectorID =
                           (Byte) decodedObj;
@@ -488,7 +488,7 @@ public class PARAM_ImpinjTransitionSingleReportData : PARAM_Custom
     len = 8;
     // The enum is read as an 8-bit unsigned value and cast without a range check, so undefined
     // values pass through.
-    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out decodedObj,
+    Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref decodedObj,
                                      typeof(UInt32), len);
     t_PARAM_ImpinjTransitionSingleReportData.Type =
                  (ENUM_ImpinjTransitionSingleReportType)(UInt32) decodedObj;

@@ -51,7 +51,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 
         public PARAM_ImpinjTransitionSingleReporting()
         {
-            VendorIdentifier = 0x000065FA;
+            VendorIdentifier = 0x0000651A;
             ParameterSubtype = 0x0000061E;
         }
 
@@ -246,7 +246,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 return null;
             }
             int len = 0;
-            object obj;
+            object obj = null;
             var accumList = new ArrayList();
             var impinjTransitionSingleReporting = new PARAM_ImpinjTransitionSingleReporting();
             int decoded_type = 0;
@@ -283,7 +283,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 throw new Exception("Input data is not a complete LLRP message");
             }
             len = 1;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(Boolean), len);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(Boolean), len);
             impinjTransitionSingleReporting.EnableUpdateReport = (Boolean)obj;
 
             // Parameter EnableEntryReport
@@ -292,7 +292,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 throw new Exception("Input data is not a complete LLRP message");
             }
             len = 1;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(Boolean), len);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(Boolean), len);
             impinjTransitionSingleReporting.EnableEntryReport = (Boolean)obj;
 
             // Parameter EnableExitReport
@@ -301,7 +301,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 throw new Exception("Input data is not a complete LLRP message");
             }
             len = 1;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(Boolean), len);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(Boolean), len);
             impinjTransitionSingleReporting.EnableExitReport = (Boolean)obj;
 
             // Parameter EnableDiagnosticReport
@@ -310,7 +310,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 throw new Exception("Input data is not a complete LLRP message");
             }
             len = 1;
-            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, out obj, typeof(Boolean), len);
+            Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(Boolean), len);
             impinjTransitionSingleReporting.EnableDiagnosticReport = (Boolean)obj;
 
 

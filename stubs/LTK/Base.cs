@@ -12,6 +12,7 @@ namespace Org.LLRP.LTK.LLRPV1
 {
     public class InvalidFieldValueException : Exception
     {
+        public InvalidFieldValueException() { }
         public InvalidFieldValueException(string message) : base(message) { }
     }
 

@@ -42,9 +42,25 @@ namespace Org.LLRP.LTK.LLRPV1.DataType
         public void CopyTo(bool[] array, int index) { Array.Copy(bits, 0, array, index, length); }
     }
 
-    /// <summary>An LLRP u1v field: a list of bits.</summary>
-    public class LLRPBitArray : List<bool>
+    /// <summary>An LLRP u1v field: a list of bits; setting Count cuts it or pads it with 0 bits.</summary>
+    public class LLRPBitArray : IEnumerable<bool>
     {
+        private readonly List<bool> bits = new List<bool>();
+
+        public int Count
+        {
+            get { return bits.Count; }
+            set { if (value < bits.Count) bits.RemoveRange(value, bits.Count - value); else bits.AddRange(new bool[value - bits.Count]); }
+        }
+
+        public bool this[int i] { get { return bits[i]; } set { bits[i] = value; } }
+
+        public void Add(bool bit) => bits.Add(bit);
+
+        public IEnumerator<bool> GetEnumerator() => bits.GetEnumerator();
+
+        IEnumerator IEnumerable.GetEnumerator() => bits.GetEnumerator();
+
         public static LLRPBitArray FromHexString(string hex)
         {
             var a = new LLRPBitArray();
@@ -180,7 +196,7 @@ namespace Org.LLRP.LTK.LLRPV1.DataType
             switch (obj)
             {
                 case string s:
-                    foreach (byte b in Encoding.UTF8.GetBytes(s)) Add(b, 8);
+                    foreach (char c in s) Add((byte)c, 8);    // one byte a character, as its count says
                     break;
                 case LLRPBitArray a:
                     bits.AddRange(a);
@@ -218,9 +234,9 @@ namespace Org.LLRP.LTK.LLRPV1.DataType
         {
             if (type == typeof(string))
             {
-                var b = new byte[len];
-                for (int i = 0; i < len; i++) b[i] = (byte)CalculateVal(ref bit_array, ref cursor, 8);
-                obj = Encoding.UTF8.GetString(b);
+                var b = new char[len];
+                for (int i = 0; i < len; i++) b[i] = (char)CalculateVal(ref bit_array, ref cursor, 8);
+                obj = new string(b);
             }
             else if (type == typeof(LLRPBitArray))
             {

@@ -1,0 +1,16 @@
+using Org.LLRP.LTK.LLRPV1.DataType;
+
+namespace Org.LLRP.LTK.LLRPV1.Impinj
+{
+/// <summary>
+/// gen_code_source::enumeration_source()
+/// </summary>
+public enum ENUM_ImpinjReportBufferMode : int
+{
+    /// <summary>
+    /// These values are the wire codes, so do not renumber them.
+    /// </summary>
+    Normal = 0,
+    Low_Latency = 1,
+}
+}

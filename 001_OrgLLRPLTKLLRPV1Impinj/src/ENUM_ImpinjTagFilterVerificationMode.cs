@@ -1,0 +1,16 @@
+using Org.LLRP.LTK.LLRPV1.DataType;
+
+namespace Org.LLRP.LTK.LLRPV1.Impinj
+{
+/// <summary>
+/// gen_code_source::enumeration_source()
+/// </summary>
+public enum ENUM_ImpinjTagFilterVerificationMode : int
+{
+    /// <summary>
+    /// These values are the wire codes, so do not renumber them.
+    /// </summary>
+    Disabled = 0,
+    Enabled = 1,
+}
+}

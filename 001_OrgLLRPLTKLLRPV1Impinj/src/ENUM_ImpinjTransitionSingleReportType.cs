@@ -1,0 +1,18 @@
+using Org.LLRP.LTK.LLRPV1.DataType;
+
+namespace Org.LLRP.LTK.LLRPV1.Impinj
+{
+/// <summary>
+/// gen_code_source::enumeration_source()
+/// </summary>
+public enum ENUM_ImpinjTransitionSingleReportType : int
+{
+    /// <summary>
+    /// These values are the wire codes, so do not renumber them.
+    /// </summary>
+    Entry = 0,
+    Update = 1,
+    Exit = 2,
+    Diagnostic = 3,
+}
+}

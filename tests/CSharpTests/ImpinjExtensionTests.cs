@@ -1,0 +1,88 @@
+using System;
+using System.Collections;
+using System.Linq;
+using System.Reflection;
+using System.Xml;
+using Org.LLRP.LTK.LLRPV1;
+using Org.LLRP.LTK.LLRPV1.DataType;
+using Org.LLRP.LTK.LLRPV1.Impinj;
+using Xunit;
+
+namespace CSharpTests
+{
+    public class ImpinjExtensionTests
+    {
+        static readonly Assembly Impinj = typeof(MSG_IMPINJ_ENABLE_EXTENSIONS).Assembly;
+
+        static BitArray Encode(PARAM_Custom p)
+        {
+            var a = new AutoGrowingBitArray();
+            p.AppendToBitArray(a);
+            var bits = new bool[a.Length];
+            a.CopyTo(bits, 0);
+            return new BitArray(bits);
+        }
+
+        static object Decode(Type t, BitArray bits, ref int cursor)
+        {
+            object[] args = { bits, cursor, bits.Length };
+            object r = t.GetMethod("FromBitArray", BindingFlags.Public | BindingFlags.Static | BindingFlags.DeclaredOnly).Invoke(null, args);
+            cursor = (int)args[1];
+            return r;
+        }
+
+        /// <summary>Sets every public field to a value other than its default, nested parameters included.</summary>
+        static object Fill(object o, int depth = 0)
+        {
+            foreach (FieldInfo f in o.GetType().GetFields(BindingFlags.Public | BindingFlags.Instance).Where(f => !f.IsInitOnly && f.DeclaringType != typeof(PARAM_Custom) && f.DeclaringType != typeof(Parameter)))
+            {
+                Type t = f.FieldType;
+                object v =
+                    t == typeof(bool) ? true :
+                    t == typeof(byte) ? (byte)0xA5 :
+                    t == typeof(ushort) ? (ushort)0xBEEF :
+                    t == typeof(uint) ? 0xDEADBEEFu :
+                    t == typeof(ulong) ? 0x0123456789ABCDEFUL :
+                    t == typeof(string) ? "Tag ÄÖ 7" :
+                    t.IsEnum ? Enum.GetValues(t).Cast<object>().Last() :
+                    t == typeof(LLRPBitArray) ? LLRPBitArray.FromHexString("3008C0FFEE") :
+                    t == typeof(UInt16Array) ? UInt16Array.FromString("1 65535 4660") :
+                    t == typeof(UInt32Array) ? (object)new UInt32Array { 7, 0xFFFFFFFF } :
+                    t == typeof(TwoBits) ? new TwoBits(3) :
+                    t.IsArray && depth < 2 ? MakeArray(t.GetElementType(), depth) :
+                    typeof(Parameter).IsAssignableFrom(t) && depth < 2 ? Fill(Activator.CreateInstance(t), depth + 1) : null;
+                if (v != null)
+                    f.SetValue(o, v);
+            }
+            return o;
+        }
+
+        static Array MakeArray(Type element, int depth)
+        {
+            Array a = Array.CreateInstance(element, 2);
+            for (int i = 0; i < 2; i++)
+                a.SetValue(Fill(Activator.CreateInstance(element), depth + 1), i);
+            return a;
+        }
+
+        static XmlNode Xml(string s) { var d = new XmlDocument(); d.LoadXml(s); return d.DocumentElement; }
+
+        public static TheoryData<string> Parameters() { var d = new TheoryData<string>(); foreach (var t in Impinj.GetTypes().Where(t => t.Name.StartsWith("PARAM_"))) d.Add(t.Name); return d; }
+
+        [Theory]
+        [MemberData(nameof(Parameters))]
+        public void EveryParameterRoundTripsThroughBinaryAndXml(string name)
+        {
+            Type t = Impinj.GetType("Org.LLRP.LTK.LLRPV1.Impinj." + name);
+            var p = (PARAM_Custom)Fill(Activator.CreateInstance(t));
+            BitArray bits = Encode(p);
+            int cursor = 0;
+            object back = null;
+            Assert.True(System.Threading.Tasks.Task.Run(() => back = Decode(t, bits, ref cursor)).Wait(5000), "decoding never ends");
+            Assert.Equal(bits.Length, cursor);
+            Assert.Equal(p.ToString(), back.ToString());
+            object fromXml = t.GetMethod("FromXmlNode", BindingFlags.Public | BindingFlags.Static | BindingFlags.DeclaredOnly).Invoke(null, new object[] { Xml(p.ToString()) });
+            Assert.Equal(p.ToString(), fromXml.ToString());
+        }
+    }
+}
