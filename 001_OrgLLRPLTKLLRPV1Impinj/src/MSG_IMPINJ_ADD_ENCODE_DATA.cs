@@ -47,7 +47,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         public MSG_IMPINJ_ADD_ENCODE_DATA()
         {
             // The vendor identifier and subtype 156 together set the type of this custom message.
-            this.VendorIdentifier = 0x000065BA;
+            this.VendorIdentifier = 0x0000651A;
             this.MessageSubtype = 156;
         }
 

@@ -52,7 +52,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         {
             // Together with the subtype below, this vendor identifier sets the type of this custom
             // message. Both values are written into every encoded frame.
-            this.VendorIdentifier = 0x000065BA;
+            this.VendorIdentifier = 0x0000651A;
             this.MessageSubtype = 155;
         }
 

@@ -33,7 +33,7 @@ public class MSG_IMPINJ_SAVE_SETTINGS : MSG_CUSTOM_MESSAGE
     /// </summary>
     public MSG_IMPINJ_SAVE_SETTINGS()
     {
-        VendorIdentifier = 0x00006522; // Impinj
+        VendorIdentifier = 0x0000651A; // Impinj
         MessageSubtype = 23;
     }
 

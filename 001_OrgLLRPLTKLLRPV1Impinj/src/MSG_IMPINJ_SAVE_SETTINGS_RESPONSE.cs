@@ -30,7 +30,7 @@ public class MSG_IMPINJ_SAVE_SETTINGS_RESPONSE : MSG_CUSTOM_MESSAGE
     /// </summary>
     public MSG_IMPINJ_SAVE_SETTINGS_RESPONSE()
     {
-        VendorIdentifier = 0x00006522; // Impinj
+        VendorIdentifier = 0x0000651A; // Impinj
         MessageSubtype = 24;
     }
 

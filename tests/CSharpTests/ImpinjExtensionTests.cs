@@ -34,7 +34,7 @@ namespace CSharpTests
         /// <summary>Sets every public field to a value other than its default, nested parameters included.</summary>
         static object Fill(object o, int depth = 0)
         {
-            foreach (FieldInfo f in o.GetType().GetFields(BindingFlags.Public | BindingFlags.Instance).Where(f => !f.IsInitOnly && f.DeclaringType != typeof(PARAM_Custom) && f.DeclaringType != typeof(Parameter)))
+            foreach (FieldInfo f in o.GetType().GetFields(BindingFlags.Public | BindingFlags.Instance).Where(f => !f.IsInitOnly && f.DeclaringType.Assembly == Impinj))
             {
                 Type t = f.FieldType;
                 object v =
@@ -76,13 +76,88 @@ namespace CSharpTests
             Type t = Impinj.GetType("Org.LLRP.LTK.LLRPV1.Impinj." + name);
             var p = (PARAM_Custom)Fill(Activator.CreateInstance(t));
             BitArray bits = Encode(p);
-            int cursor = 0;
+            int cursor = 32;
+            Assert.Equal(25882UL, Util.CalculateVal(ref bits, ref cursor, 32));   // Impinj's vendor id on the wire
+            cursor = 0;
             object back = null;
             Assert.True(System.Threading.Tasks.Task.Run(() => back = Decode(t, bits, ref cursor)).Wait(5000), "decoding never ends");
             Assert.Equal(bits.Length, cursor);
             Assert.Equal(p.ToString(), back.ToString());
             object fromXml = t.GetMethod("FromXmlNode", BindingFlags.Public | BindingFlags.Static | BindingFlags.DeclaredOnly).Invoke(null, new object[] { Xml(p.ToString()) });
             Assert.Equal(p.ToString(), fromXml.ToString());
+        }
+    
+        public static TheoryData<string> Messages() { var d = new TheoryData<string>(); foreach (var t in Impinj.GetTypes().Where(t => t.Name.StartsWith("MSG_"))) d.Add(t.Name); return d; }
+
+        [Theory]
+        [MemberData(nameof(Messages))]
+        public void EveryMessageRoundTripsWithItsLengthField(string name)
+        {
+            Type t = Impinj.GetType("Org.LLRP.LTK.LLRPV1.Impinj." + name);
+            var m = (MSG_CUSTOM_MESSAGE)Fill(Activator.CreateInstance(t));
+            m.MSG_ID = 77;
+            ((IList)t.GetField("Custom").GetValue(m)).Add(new PARAM_Custom { VendorIdentifier = 25882, ParameterSubtype = 9999, Data = new byte[] { 1, 2, 3 } });
+            var bits = new BitArray(m.ToBitArray());
+            int cursor = 16;
+            Assert.Equal((ulong)bits.Length / 8, Util.CalculateVal(ref bits, ref cursor, 32));
+            cursor = 80;
+            Assert.Equal(25882UL, Util.CalculateVal(ref bits, ref cursor, 32));
+            cursor = 0;
+            object back = Decode(t, bits, ref cursor);
+            Assert.Equal(bits.Length, cursor);
+            Assert.Equal(m.ToString(), back.ToString());
+            Assert.Contains("<Data>010203</Data>", back.ToString());
+            object fromXml = t.GetMethod("FromString").Invoke(null, new object[] { m.ToString() });
+            Assert.Equal(m.ToString(), fromXml.ToString());
+        }
+
+        [Fact]
+        public void EnablingExtensionsLetsTheFactoryFindImpinjParametersByVendorAndSubtype()
+        {
+            var msg = new MSG_IMPINJ_ENABLE_EXTENSIONS();
+            var inner = new PARAM_ImpinjEncodeDataKillPassword { KillPassword = 0xCAFE };
+            var unknown = new PARAM_Custom { VendorIdentifier = 25882, ParameterSubtype = 1, Data = new byte[] { 0xAB } };
+            var outer = new PARAM_ImpinjEncodeData { ImpinjEncodeDataKillPassword = inner };
+            Assert.True(outer.AddCustomParameter(unknown));
+            BitArray bits = Encode(outer);
+
+            int cursor = 0;
+            ICustom_Parameter found = CustomParamDecodeFactory.DecodeCustomParameter(ref bits, ref cursor, bits.Length);
+            var back = Assert.IsType<PARAM_ImpinjEncodeData>(found);
+            Assert.Equal(0xCAFEu, back.ImpinjEncodeDataKillPassword.KillPassword);
+            // an Impinj subtype no class has stays a plain custom parameter
+            Assert.Equal(typeof(PARAM_Custom), back.Custom[0].GetType());
+            Assert.Equal(1u, ((PARAM_Custom)back.Custom[0]).ParameterSubtype);
+
+            XmlNode node = Xml(outer.ToString());
+            Assert.IsType<PARAM_ImpinjEncodeData>(CustomParamDecodeFactory.DecodeXmlNodeToCustomParameter(node));
+        }
+
+        [Fact]
+        public void AnotherParameterRewindsTheCursorAndTruncatedInputThrows()
+        {
+            BitArray bits = Encode(new PARAM_ImpinjEncodeDataKillPassword { KillPassword = 5 });
+            int cursor = 0;
+            // another subtype of the same vendor: not taken, the cursor is back at the start
+            Assert.Null(PARAM_ImpinjEncodeDataUserMemory.FromBitArray(ref bits, ref cursor, bits.Length));
+            Assert.Equal(0, cursor);
+            // another vendor
+            var other = new PARAM_ImpinjEncodeDataKillPassword { VendorIdentifier = 1 };
+            BitArray otherBits = Encode(other);
+            Assert.Null(PARAM_ImpinjEncodeDataKillPassword.FromBitArray(ref otherBits, ref cursor, otherBits.Length));
+            Assert.Equal(0, cursor);
+            // a standard parameter is not a custom one
+            var status = new AutoGrowingBitArray();
+            new PARAM_LLRPStatus().AppendToBitArray(status);
+            var statusBits = new bool[status.Length];
+            status.CopyTo(statusBits, 0);
+            var sb = new BitArray(statusBits);
+            Assert.Null(CustomParamDecodeFactory.DecodeCustomParameter(ref sb, ref cursor, sb.Length));
+            Assert.Equal(0, cursor);
+
+            var cut = new BitArray(bits.Length - 16);
+            for (int i = 0; i < cut.Length; i++) cut[i] = bits[i];
+            Assert.ThrowsAny<Exception>(() => PARAM_ImpinjEncodeDataKillPassword.FromBitArray(ref cut, ref cursor, cut.Length));
         }
     }
 }
