@@ -125,11 +125,8 @@ namespace Org.LLRP.LTK.LLRPV1.DataType
     /// <summary>A custom (vendor) parameter.</summary>
     public interface ICustom_Parameter : IParameter { }
 
-    public class ParamArrayList : List<IParameter>
-    {
-        public new void Add(IParameter p) => base.Add(p);
-        public int Length => Count;
-    }
+    /// <summary>A list of parameters of the kinds a union allows.</summary>
+    public class ParamArrayList : ArrayList { }
 
     public class CustomParameterArrayList : List<ICustom_Parameter>
     {

@@ -1,11 +1,12 @@
 // Stand-in for the reader SDK (namespace Impinj.OctaneSdk), which no registry serves: only the
 // members that 003 ImpinjListener calls. ImpinjReader talks to the reader stand-in (stubs/Reader)
 // on TCP port 5084 with a small line protocol: it sends "START" and "STOP", the reader sends one
-// line "EPC antenna microseconds-since-the-Unix-epoch" for each read while reading is on.
+// line "REPORT EPC antenna microseconds-since-the-Unix-epoch" for each read while reading is on.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
+using System.Linq;
 using System.Net.Sockets;
 using System.Threading;
 
@@ -108,7 +109,7 @@ namespace Impinj.OctaneSdk
             {
                 for (string line; (line = reader.ReadLine()) != null; )
                 {
-                    string[] f = line.Split(' ');
+                    string[] f = line.Split(' ').Skip(1).ToArray();
                     var report = new TagReport();
                     report.Tags.Add(new Tag
                     {
