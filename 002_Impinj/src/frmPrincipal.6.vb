@@ -106,7 +106,7 @@ Partial Public Class frmPrincipal
         Try
             ret = True
 
-            DireccionIP = "169.254.21.83"
+            DireccionIP = My.Settings.DireccionIP
             Puerto = "5000"
 
 

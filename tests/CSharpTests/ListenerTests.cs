@@ -145,7 +145,7 @@ namespace CSharpTests
         {
             File.WriteAllText("ImpinjListener.ini", "[Impinj]\nIP=127.0.0.1\naikakanavat=ABCD\nrutiini=1\n");
             File.WriteAllText("tags.txt", "000000000000000000000065 1\n0000000000000000000000C8 2\n000000000000000000000065 1\n00000000000000000000012C 3\n000000000000000000000190 4\n");
-            var reader = Process.Start(new ProcessStartInfo("mono", Path.Combine(ExTimeFixture.Root, "stubs/Reader/bin/Debug/net48/Reader.exe") + " tags.txt") { UseShellExecute = false, RedirectStandardOutput = true });
+            var reader = Process.Start(new ProcessStartInfo("mono", Path.Combine(ExTimeFixture.Root, "stubs/Reader/bin/Debug/net48/Reader.exe") + " tags.txt --telnet 0") { UseShellExecute = false, RedirectStandardOutput = true });
             try
             {
                 reader.StandardOutput.ReadLine();   // listening

@@ -42,6 +42,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("169.254.21.83")> _
+        Public ReadOnly Property DireccionIP() As String
+            Get
+                Return CType(Me("DireccionIP"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
