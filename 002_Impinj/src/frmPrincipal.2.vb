@@ -417,6 +417,7 @@ Partial Public Class frmPrincipal
             If sumaTiempos(UltimoTiempoTagDePrueba, "00:00:02.000") < tiempoTemporalParticipante Then
                 datoResultado = "PRUEBA  " + Format(Val(TagDePrueba), "000000") + "     " + tiempoTemporalParticipante + "          " + Format(Val(antena), "00")
                 lstLista.Items.Add(datoResultado)
+                UltimoTiempoTagDePrueba = tiempoTemporalParticipante
             End If
 
         Catch ex As Exception

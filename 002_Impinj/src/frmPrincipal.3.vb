@@ -287,7 +287,7 @@ Partial Public Class frmPrincipal
 
     End Function
 
-    Private Sub SalidaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SalidaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalidaToolStripMenuItem.Click
 
         GenerarToolStripMenuItem.Enabled = False
 
@@ -306,7 +306,7 @@ Partial Public Class frmPrincipal
         inicializoTablasContadores()
     End Sub
 
-    Private Sub FicheroToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FicheroToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FicheroToolStripMenuItem.Click
 
         GenerarToolStripMenuItem.Enabled = False
         btnInicio.Enabled = True
@@ -322,7 +322,7 @@ Partial Public Class frmPrincipal
 
     End Sub
 
-    Private Sub HoraDeSalidaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HoraDeSalidaToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HoraDeSalidaToolStripMenuItem.Click
 
         GenerarToolStripMenuItem.Enabled = False
         btnInicio.Enabled = True

@@ -88,13 +88,6 @@ Partial Public Class frmPrincipal
     End Sub
     Private Sub LecturaDeFicherosToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LecturaDeFicherosToolStripMenuItem.Click
     End Sub
-    Private Sub SalidaToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SalidaToolStripMenuItem.Click
-    End Sub
-
-    Private Sub FicheroToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FicheroToolStripMenuItem.Click
-    End Sub
-    Private Sub HoraDeSalidaToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HoraDeSalidaToolStripMenuItem.Click
-    End Sub
 
 #End Region
 
@@ -214,9 +207,8 @@ Partial Public Class frmPrincipal
     End Sub
     Private Sub cmbPotencia_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPotencia.SelectedIndexChanged
         Try
-            ' While Potencia is 0, choosing a power does nothing. Val gives 0 for non-numeric
-            ' text, so after such text this handler ignores every later choice.
-            If Potencia <> 0 Then
+            ' A power is chosen only while ComboBox3 has switched the transmit power on.
+            If FlagPotenciaActivada = True Then
                 If cmbPotencia.Text = "MINIMA" Then
                     Potencia = 1
                 ElseIf cmbPotencia.Text = "MAXIMA" Then
@@ -265,8 +257,10 @@ Partial Public Class frmPrincipal
                 ParticipanteTE(i).tag = Val(Mid(linea, 11, 16))
                 ' The time is characters 31 to 42 of the line.
                 ParticipanteTE(i).tiempo = Mid(linea, 31, 12)
+                i = i + 1
             End While
             objetoleer.Close()
+            NumeroDeParticipantesTE = i
             ' The table is processed only after the whole file has been read and closed.
             leo_tabla_entrada()
 

@@ -1,6 +1,6 @@
 // Stand-in for the LLRP Toolkit core assembly (see DataType.cs): LLRPClient, the connection to a
 // reader. It talks to the reader stand-in (stubs/Reader) on TCP port 5084 with a line protocol:
-//   request   NAME msgID args        (ADD_ROSPEC msgID rospecID state stopTimeoutMs antennas,
+//   request   NAME msgID args        (ADD_ROSPEC msgID rospecID state stopTimeoutMs antennas power,
 //                                      DELETE/ENABLE/DISABLE/START_ROSPEC msgID rospecID,
 //                                      GET_ROSPECS msgID, SET_READER_CONFIG msgID)
 //   answer    RESPONSE msgID [rospecID:state ...]  or  ERROR msgID statusCode description
@@ -133,8 +133,10 @@ namespace Org.LLRP.LTK.LLRPV1
                 : stop.ROSpecStopTriggerType == ENUM_ROSpecStopTriggerType.Duration ? stop.DurationTriggerValue
                 : stop.ROSpecStopTriggerType == ENUM_ROSpecStopTriggerType.GPI_With_Timeout ? stop.GPITriggerValue?.Timeout ?? 0 : 0;
             var antennas = r.SpecParameter.OfType<PARAM_AISpec>().SelectMany(a => a.AntennaIDs).ToList();
-            return Transact<MSG_ADD_ROSPEC_RESPONSE>(string.Format(CultureInfo.InvariantCulture, "ADD_ROSPEC {0} {1} {2} {3}",
-                r.ROSpecID, r.CurrentState, stopAfter, antennas.Count == 0 ? "-" : string.Join(",", antennas)), out msg_err, time_out);
+            PARAM_RFTransmitter transmitter = r.SpecParameter.OfType<PARAM_AISpec>().SelectMany(a => a.InventoryParameterSpec ?? new PARAM_InventoryParameterSpec[0])
+                .SelectMany(i => i.AntennaConfiguration ?? new PARAM_AntennaConfiguration[0]).Select(c => c.RFTransmitter).FirstOrDefault(t => t != null);
+            return Transact<MSG_ADD_ROSPEC_RESPONSE>(string.Format(CultureInfo.InvariantCulture, "ADD_ROSPEC {0} {1} {2} {3} {4}",
+                r.ROSpecID, r.CurrentState, stopAfter, antennas.Count == 0 ? "-" : string.Join(",", antennas), transmitter?.TransmitPower ?? 0), out msg_err, time_out);
         }
 
         public MSG_DELETE_ROSPEC_RESPONSE DELETE_ROSPEC(MSG_DELETE_ROSPEC msg, out MSG_ERROR_MESSAGE msg_err, int time_out) =>
