@@ -64,6 +64,9 @@ Friend Module Ayudas
     ''' without Load's dialogs and reader connection, its files in the current folder.
     ''' </summary>
     Friend Function Principal() As frmPrincipal
+        ' what an earlier test left switched on must be off before the form's controls are set
+        FlagPotenciaActivada = False : Potencia = 0 : FlagConectadoTCP = False
+        reader = New Org.LLRP.LTK.LLRPV1.LLRPClient
         Global.Impinj.My.MyProject.Forms.frmPrincipal = Nothing
         Dim f As frmPrincipal = Global.Impinj.My.MyProject.Forms.frmPrincipal
         Dim carga As MethodInfo = GetType(frmPrincipal).GetMethod("frmPrincipal_Load", BindingFlags.NonPublic Or BindingFlags.Instance)

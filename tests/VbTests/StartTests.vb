@@ -5,7 +5,7 @@ Public Class StartTests
 
     ''' <summary>A device's telnet command line on a loopback port: what the client answered to the
     ''' option request, and the lines it sent, are kept.</summary>
-    Private Class Dispositivo
+    Friend Class Dispositivo
         Public ReadOnly Puerto As Integer
         Public Negociacion As Byte() = New Byte(2) {}
         Public ReadOnly Lineas As New List(Of String)
