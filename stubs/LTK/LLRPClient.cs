@@ -3,7 +3,7 @@
 //   request   NAME msgID args        (ADD_ROSPEC msgID rospecID state stopTimeoutMs antennas power,
 //                                      DELETE/ENABLE/DISABLE/START_ROSPEC msgID rospecID,
 //                                      GET_ROSPECS msgID, SET_READER_CONFIG msgID)
-//   answer    RESPONSE msgID [rospecID:state ...]  or  ERROR msgID statusCode description
+//   answer    RESPONSE msgID statusCode [description | rospecID:state ...]  or  ERROR msgID statusCode description
 //   report    REPORT epcHex antenna firstSeenMicrosecondsSinceTheUnixEpoch
 using System;
 using System.Collections.Generic;
@@ -84,8 +84,9 @@ namespace Org.LLRP.LTK.LLRPV1
             return new MSG_RO_ACCESS_REPORT { TagReportData = new[] { data } };
         }
 
-        /// <summary>Sends a request and waits for its answer: the response, or null with msg_err set
-        /// when the reader answers an error, or null when it does not answer within timeout ms.</summary>
+        /// <summary>Sends a request and waits for its answer: the response (its LLRPStatus says whether
+        /// the reader carried it out), or null with msg_err set when the reader answers an error
+        /// message, or null when it does not answer within timeout ms.</summary>
         private T Transact<T>(string request, out MSG_ERROR_MESSAGE msg_err, int timeout) where T : LLRPMessage, new()
         {
             msg_err = null;
@@ -106,18 +107,17 @@ namespace Org.LLRP.LTK.LLRPV1
                 }
                 answers.Remove(id);
             }
+            var status = new PARAM_LLRPStatus { StatusCode = (ENUM_StatusCode)int.Parse(f[2]) };
+            if (status.StatusCode != ENUM_StatusCode.M_Success)
+                status.ErrorDescription = string.Join(" ", f.Skip(3));
             if (f[0] == "ERROR")
             {
-                msg_err = new MSG_ERROR_MESSAGE
-                {
-                    MSG_ID = id,
-                    LLRPStatus = new PARAM_LLRPStatus { StatusCode = (ENUM_StatusCode)int.Parse(f[2]), ErrorDescription = string.Join(" ", f.Skip(3)) },
-                };
+                msg_err = new MSG_ERROR_MESSAGE { MSG_ID = id, LLRPStatus = status };
                 return null;
             }
-            var response = new T { MSG_ID = id, LLRPStatus = new PARAM_LLRPStatus { StatusCode = ENUM_StatusCode.M_Success } };
+            var response = new T { MSG_ID = id, LLRPStatus = status };
             if (response is MSG_GET_ROSPECS_RESPONSE list)
-                list.ROSpec = f.Skip(2).Select(s => s.Split(':')).Select(s => new PARAM_ROSpec
+                list.ROSpec = f.Skip(3).Select(s => s.Split(':')).Select(s => new PARAM_ROSpec
                 {
                     ROSpecID = uint.Parse(s[0]),
                     CurrentState = (ENUM_ROSpecState)Enum.Parse(typeof(ENUM_ROSpecState), s[1]),

@@ -6,7 +6,8 @@
 //   stubs/OctaneSdk sends START / STOP: reading is on between them, on every antenna.
 //   stubs/LTK's LLRPClient sends requests (see LLRPClient.cs): the reader keeps ROSpecs by id
 //   (Disabled, Inactive, Active); reading is on while one is Active, on the antennas its AISpec
-//   lists, until its stop timeout.
+//   lists, until its stop timeout. A request it refuses (an unknown id, a wrong state) is answered
+//   with an error status; a message it does not know, with an error message.
 //   Reads go out as "REPORT epc antenna microseconds-since-the-Unix-epoch".
 // Telnet port: login and password prompts, a '>' prompt, "show system summary" and
 // "config system time HH:MM:SS". Its sysName is its own name (--name), never a product's.
@@ -143,7 +144,7 @@ namespace ReaderStandIn
             string id = f.Length > 1 ? f[1] : "0";
             uint spec = f.Length > 2 ? uint.Parse(f[2]) : 0;
             rospecs.TryGetValue(spec, out ROSpec r);
-            string error(string text) => "ERROR " + id + " 101 " + text;   // M_FieldError
+            string error(string text) => "RESPONSE " + id + " 101 " + text;   // refused: M_FieldError in the response's status
             switch (f[0])
             {
                 case "ADD_ROSPEC":
@@ -179,13 +180,13 @@ namespace ReaderStandIn
                     r.ActiveUntil = DateTime.UtcNow.AddMilliseconds(r.StopAfterMs);
                     break;
                 case "GET_ROSPECS":
-                    return "RESPONSE " + id + string.Concat(rospecs.Select(p => " " + p.Key + ":" + p.Value.State));
+                    return "RESPONSE " + id + " 0" + string.Concat(rospecs.Select(p => " " + p.Key + ":" + p.Value.State));
                 case "SET_READER_CONFIG":
                     break;
                 default:
                     return "ERROR " + id + " 109 unsupported message " + f[0];   // M_UnsupportedMessage
             }
-            return "RESPONSE " + id;
+            return "RESPONSE " + id + " 0";
         }
 
         /// <summary>The telnet command line.</summary>

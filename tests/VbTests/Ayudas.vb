@@ -92,6 +92,7 @@ Friend Module Ayudas
         FicheroInsertados = directorio & "\INSERTADOS.txt"
         FicheroEliminados = directorio & "\ELIMINADOS.txt"
         FicheroResultadosBackup = directorio & "\RESULT_BACKUP.txt"
+        f.txtCorredor.Text = "" : f.txtHoras.Text = "" : f.txtMinutos.Text = "" : f.txtSegundos.Text = ""
         f.lstLista.Items.Clear()
         f.tmrTiempo.Start()
         f.Show()

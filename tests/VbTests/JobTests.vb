@@ -88,8 +88,8 @@ Public Class JobTests
     <Fact>
     Public Sub ManualInsertAndDelete()
         Dim f As frmPrincipal = Principal()
-        HoraInicio = TimeString
         HoraActual = TimeString
+        HoraInicio = f.restaTiemposSinMs(HoraActual, "00:01:00")
 
         ' T6: a bib with no time takes the clock; typed times are the race time
         f.txtCorredor.Text = "42"
@@ -100,7 +100,7 @@ Public Class JobTests
         Llamar(f, "txtMinutos_KeyPress", f.txtMinutos, New KeyPressEventArgs(ChrW(13)))
         Assert.Equal(2, NumeroDeParticipantesTE)
         Assert.Equal("000042", ParticipanteTE(0).tag)
-        Assert.StartsWith("00:00:0", ParticipanteTE(0).tiempo)
+        Assert.StartsWith("00:01:00.", ParticipanteTE(0).tiempo)
         Assert.Equal("000007", ParticipanteTE(1).tag)
         Assert.StartsWith("01:05:00.", ParticipanteTE(1).tiempo)
         Assert.Equal(2, File.ReadAllLines("INSERTADOS.txt").Length)
