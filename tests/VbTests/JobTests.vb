@@ -359,4 +359,34 @@ Public Class JobTests
         Assert.True(Global.Impinj.My.MyProject.Forms.frmAcerca.Visible)
     End Sub
 
+    <Fact>
+    Public Sub ChipEarlierThanRecordedMovesTheStartLaterAndAMissingChipIsSaid()
+        Dim f As frmPrincipal = Principal()
+        HoraInicio = "10:00:00"
+        HoraInicioUltima = HoraInicio
+        Corredor("000042", "00:09:10.500")
+        Corredor("000043", "00:20:00.500")
+        TiempoDeTag = "00:09:00.000"
+        ChipDeControl = "42"
+        f.calculo_tiempo_chip()
+        Assert.Equal("10:00:10", HoraInicio)
+        Assert.Equal({"00:09:00.000", "00:19:50.000"}, ParticipanteTE.Take(2).Select(Function(p) p.tiempo).ToArray())
+
+        ChipDeControl = "44"
+        Assert.Equal({"Chip no encontrado"}, Responder(DialogResult.OK, Sub() f.calculo_tiempo_chip()))
+        Assert.Equal("10:00:10", HoraInicio)
+    End Sub
+
+    <Fact>
+    Public Sub ALongRaceShowsItsLastRows()
+        Dim f As frmPrincipal = Principal()
+        For i As Integer = 1 To 25
+            Corredor(Format(i, "000000"), "00:10:" & Format(i, "00") & ".000")
+        Next
+        f.leo_tabla_entrada()
+        Assert.Equal(DATOSMOSTRADOS, f.lstLista.Items.Count)
+        Assert.StartsWith("000007    000007     00:10:07.000", f.lstLista.Items(0))
+        Assert.StartsWith("000025    000025", f.lstLista.Items(18))
+    End Sub
+
 End Class
