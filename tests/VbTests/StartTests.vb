@@ -76,4 +76,31 @@ Public Class StartTests
         Assert.Equal("01:02:03", f.restaTiemposSinMs("11:02:03", "10:00:00"))
     End Sub
 
+    <Fact>
+    Public Sub StartDialogsSetTheReaderTypeAndTheResultsFileAndThePasswordRefusesOthers()
+        Dim f As frmPrincipal = Principal()
+
+        Dim opciones As frmOpciones = Global.Impinj.My.MyProject.Forms.frmOpciones
+        opciones.Show()
+        opciones.rbSI91.Checked = True
+        opciones.cmdAceptar.PerformClick()
+        Assert.Equal(LECTOR_SI91, TipoDeLector)
+
+        Dim actualizar As frmActualizar = Global.Impinj.My.MyProject.Forms.frmActualizar
+        actualizar.Show()
+        actualizar.txtFichero.Text = "carrera.txt"
+        actualizar.cmdAceptar.PerformClick()
+        Assert.Equal("carrera.txt", FicheroResultados)
+        Assert.Equal("carrera.txt", f.txtResultados.Text)
+
+        ' the reader check: anyone but the operator is refused
+        Dim clave As frmPassword = Global.Impinj.My.MyProject.Forms.frmPassword
+        clave.Show()
+        clave.txtUsuario.Text = USUARIO
+        clave.txtClave.Text = "otra"
+        Assert.Equal({"Usuario o clave no válidos"}, Responder(DialogResult.OK, Sub() clave.cmdAceptar.PerformClick()))
+        Assert.False(FlagPassword)
+        f.Dispose()
+    End Sub
+
 End Class
