@@ -8,7 +8,7 @@ using Mono.Data.Sqlite;
 
 namespace ADODB
 {
-    public enum DataTypeEnum { adInteger = 3, adVarWChar = 202 }
+    public enum DataTypeEnum { adVarWChar = 202 }
 
     public enum ParameterDirectionEnum { adParamInput = 1 }
 
@@ -78,7 +78,7 @@ namespace ADOX
 {
     using ADODB;
 
-    public enum DataTypeEnum { adInteger = 3, adVarWChar = 202 }
+    public enum DataTypeEnum { adVarWChar = 202 }
 
     public class Column
     {
@@ -107,7 +107,7 @@ namespace ADOX
         /// <summary>Creates the table in the catalog's database.</summary>
         public void Append(Table table)
         {
-            string columns = string.Join(", ", table.Columns.list.Select(c => "\"" + c.Name + "\" " + (c.Type == DataTypeEnum.adInteger ? "INTEGER" : "NVARCHAR(" + c.DefinedSize + ")")));
+            string columns = string.Join(", ", table.Columns.list.Select(c => "\"" + c.Name + "\" NVARCHAR(" + c.DefinedSize + ")"));
             using (var cmd = new Mono.Data.Sqlite.SqliteCommand("CREATE TABLE \"" + table.Name + "\" (" + columns + ")", ((Connection)catalog.ActiveConnection).sqlite))
                 cmd.ExecuteNonQuery();
         }

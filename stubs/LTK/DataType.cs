@@ -73,8 +73,6 @@ namespace Org.LLRP.LTK.LLRPV1.DataType
             return a;
         }
 
-        public static LLRPBitArray FromString(string hex) => FromHexString(hex);
-
         public string ToHexString()
         {
             var s = new StringBuilder();
@@ -91,29 +89,18 @@ namespace Org.LLRP.LTK.LLRPV1.DataType
         public override string ToString() => ToHexString();
     }
 
-    public class UInt16Array : List<ushort>
-    {
-        public static UInt16Array FromString(string str) => (UInt16Array)Util.ParseArrayTypeFromString(str, "u16v", "");
-        public string ToHexString() => Util.ConvertArrayTypeToString(this, "u16v", "Hex");
-        public override string ToString() => Util.ConvertArrayTypeToString(this, "u16v", "");
-    }
+    public class UInt16Array : List<ushort> { }
 
-    public class UInt32Array : List<uint>
-    {
-        public override string ToString() => Util.ConvertArrayTypeToString(this, "u32v", "");
-    }
+    public class UInt32Array : List<uint> { }
 
     /// <summary>An LLRP u2 field.</summary>
     public class TwoBits
     {
         private readonly ushort value;
         public TwoBits(ushort value) { this.value = (ushort)(value & 3); }
-        public TwoBits(bool high, bool low) : this((ushort)((high ? 2 : 0) | (low ? 1 : 0))) { }
         public ushort ToInt() => value;
         public static TwoBits FromString(string str) => new TwoBits(ushort.Parse(str.Trim(), CultureInfo.InvariantCulture));
         public override string ToString() => value.ToString(CultureInfo.InvariantCulture);
-        public override bool Equals(object obj) => obj is TwoBits t && t.value == value;
-        public override int GetHashCode() => value;
     }
 
     public interface IParameter

@@ -46,7 +46,7 @@ namespace CSharpTests
                     t == typeof(string) ? "Tag ÄÖ 7" :
                     t.IsEnum ? Enum.GetValues(t).Cast<object>().Last() :
                     t == typeof(LLRPBitArray) ? LLRPBitArray.FromHexString("3008C0FFEE") :
-                    t == typeof(UInt16Array) ? UInt16Array.FromString("1 65535 4660") :
+                    t == typeof(UInt16Array) ? (UInt16Array)Util.ParseArrayTypeFromString("1 65535 4660", "u16v", "") :
                     t == typeof(UInt32Array) ? (object)new UInt32Array { 7, 0xFFFFFFFF } :
                     t == typeof(TwoBits) ? new TwoBits(3) :
                     t.IsArray && depth < 2 ? MakeArray(t.GetElementType(), depth) :
