@@ -122,16 +122,6 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
       }
     }
 
-    public override void ToBitArray(ref Boolean[] bit_array, ref int cursor)
-    {
-      AutoGrowingBitArray bArr = new AutoGrowingBitArray();
-      this.AppendToBitArray(bArr);
-      bool[] bits = new bool[bArr.Length];
-      bArr.CopyTo(bits, 0);
-      bits.CopyTo(bit_array, cursor);
-      cursor += bits.Length;
-    }
-
     public static new PARAM_ImpinjEncodeDataDetailedResult FromBitArray(ref BitArray bit_array, ref int cursor, int length)
     {
       if (cursor >= length)
