@@ -323,7 +323,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             try
             {
                 // A missing or invalid MessageID is ignored, leaving the default ID.
-                msg_IMPINJ_ADD_ENCODE_DATA.MSG_ID = Convert.ToUInt16(XmlUtil.GetNodeAttrValue(nodeRoot, "MessageID"));
+                msg_IMPINJ_ADD_ENCODE_DATA.MSG_ID = Convert.ToUInt32(XmlUtil.GetNodeAttrValue(nodeRoot, "MessageID"));
             }
             catch
             {

@@ -325,8 +325,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             try
             {
                 // A missing or out-of-range MessageID is swallowed, leaving the default ID.
-                // Convert.ToUInt16 limits it to 0..65535.
-                msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.MSG_ID = Convert.ToUInt16(XmlUtil.GetNodeAttrValue(nodeRoot, "MessageID"));
+                msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.MSG_ID = Convert.ToUInt32(XmlUtil.GetNodeAttrValue(nodeRoot, "MessageID"));
             }
             catch
             {

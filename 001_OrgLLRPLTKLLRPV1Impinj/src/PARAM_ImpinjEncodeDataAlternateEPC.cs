@@ -136,7 +136,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
       result += "    xmlns:xsi=\"http://www.w3.org/2001/XMLSchema-instance\"\n";
       result += String.Format("    xsi:schemaLocation=\"{0} {1}\"", "http://developer.impinj.com/ltk/schema/encoding/xml/1.20", "http://developer.impinj.com/ltk/schema/encoding/xml/1.20/impinj.xsd") + "\r\n>";
       result += "\r\n";
-      result += "  <Impinj:EPC>" + Util.ConvertArrayTypeToString(this.EPC, "u1v", "Hex") + "</Impinj:EPC>";
+      result += "  <Impinj:EPC Count=\"" + EPC.Count + "\">" + Util.ConvertArrayTypeToString(this.EPC, "u1v", "Hex") + "</Impinj:EPC>";
       result += "\r\n";
       if (this.Custom != null)
       {
@@ -161,6 +161,9 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 
       nodeValue = XmlUtil.GetNodeValue(node, "EPC");
       good.EPC = (LLRPBitArray)Util.ParseArrayTypeFromString(nodeValue, "u1v", "Hex");
+      nodeValue = XmlUtil.GetNodeAttribute(node, "EPC", "Count");
+      if (nodeValue != String.Empty)
+        good.EPC.Count = Convert.ToInt32(nodeValue);
 
       string[] subParamNames = new string[] { "EPC" };
       ArrayList customNodes = XmlUtil.GetXmlNodeCustomChildren(node, subParamNames, nsmgr);

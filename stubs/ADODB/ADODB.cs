@@ -40,7 +40,6 @@ namespace ADODB
 
     public class Parameter
     {
-        public string Name;
         public object Value;
     }
 
@@ -58,7 +57,7 @@ namespace ADODB
         public Parameters Parameters { get; } = new Parameters();
 
         public Parameter CreateParameter(string name, DataTypeEnum type, ParameterDirectionEnum direction, int size, object value) =>
-            new Parameter { Name = name, Value = value };
+            new Parameter { Value = value };
 
         public void Execute()
         {
@@ -83,14 +82,13 @@ namespace ADOX
     public class Column
     {
         public string Name;
-        public DataTypeEnum Type;
         public int DefinedSize;
     }
 
     public class Columns
     {
         internal readonly List<Column> list = new List<Column>();
-        public void Append(string name, DataTypeEnum type, int definedSize) => list.Add(new Column { Name = name, Type = type, DefinedSize = definedSize });
+        public void Append(string name, DataTypeEnum type, int definedSize) => list.Add(new Column { Name = name, DefinedSize = definedSize });
     }
 
     public class Table

@@ -1,8 +1,8 @@
 /* Stand-in for the ExTime timing program that 003 ImpinjListener forwards to. A native program
    named ExTime, so that Process.GetProcessesByName("ExTime") finds it under Mono. It prints each
    message handed to it by PostMessage (stubs/WinApi: a UDP datagram "msg wParam lParam" on
-   127.0.0.1, port EXTIME_PORT, default 1445) and, started as `ExTime connect [port]`, connects to
-   ImpinjListener on TCP (default 1444) and prints each line that arrives. */
+   127.0.0.1, port EXTIME_PORT, default 1445) and, started as `ExTime connect`, connects to
+   ImpinjListener on TCP port 1444 and prints each line that arrives. */
 #include <arpa/inet.h>
 #include <poll.h>
 #include <stdio.h>
@@ -20,7 +20,7 @@ int main(int argc, char **argv)
     if (bind(p[0].fd, (struct sockaddr *)&a, sizeof a)) { perror("ExTime: bind"); return 1; }
     setvbuf(stdout, NULL, _IOLBF, 0);
     if (argc > 1 && !strcmp(argv[1], "connect")) {
-        a.sin_port = htons(argc > 2 ? atoi(argv[2]) : 1444);
+        a.sin_port = htons(1444);
         p[1].fd = socket(AF_INET, SOCK_STREAM, 0);
         while (connect(p[1].fd, (struct sockaddr *)&a, sizeof a)) sleep(1);
         printf("connected\n");

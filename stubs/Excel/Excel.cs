@@ -81,7 +81,6 @@ namespace Excel
 
         public string NumberFormat
         {
-            get { return sheet.text ? "@" : "General"; }
             set { sheet.text = value == "@"; }
         }
 

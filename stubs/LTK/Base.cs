@@ -170,19 +170,25 @@ namespace Org.LLRP.LTK.LLRPV1
         }
 
         /// <summary>Decodes the custom parameter at the cursor, or returns null with the cursor unmoved
-        /// when a custom parameter does not stand there.</summary>
+        /// when a custom parameter does not stand there; throws when the data ends inside one.</summary>
         public static ICustom_Parameter DecodeCustomParameter(ref BitArray bit_array, ref int cursor, int length)
         {
             int start = cursor;
-            if (cursor + 96 > length || bit_array[cursor])
+            if (cursor >= length || bit_array[cursor])
                 return null;
+            if (cursor + 32 > length)
+                throw new Exception("Input data is not a complete LLRP message");
             cursor += 6;
             bool custom = Util.CalculateVal(ref bit_array, ref cursor, 10) == 1023;
-            cursor += 16;
-            var id = Tuple.Create((uint)Util.CalculateVal(ref bit_array, ref cursor, 32), (uint)Util.CalculateVal(ref bit_array, ref cursor, 32));
+            int end = start + 8 * (int)Util.CalculateVal(ref bit_array, ref cursor, 16);
             cursor = start;
             if (!custom)
                 return null;
+            if (end > length || end < start + 96)
+                throw new Exception("Input data is not a complete LLRP message");
+            cursor += 32;
+            var id = Tuple.Create((uint)Util.CalculateVal(ref bit_array, ref cursor, 32), (uint)Util.CalculateVal(ref bit_array, ref cursor, 32));
+            cursor = start;
             Type t;
             lock (byId)
                 byId.TryGetValue(id, out t);
@@ -206,16 +212,10 @@ namespace Org.LLRP.LTK.LLRPV1
         }
     }
 
-    /// <summary>Keeps the loaded vendor extension assemblies that hold custom messages.</summary>
+    /// <summary>Where the toolkit learns of a vendor extension's custom messages; each message class
+    /// decodes itself, so the stand-in keeps nothing.</summary>
     public static class CustomMsgDecodeFactory
     {
-        static readonly List<Assembly> assemblies = new List<Assembly>();
-
-        public static void LoadVendorExtensionAssembly(Assembly assembly)
-        {
-            lock (assemblies)
-                if (!assemblies.Contains(assembly))
-                    assemblies.Add(assembly);
-        }
+        public static void LoadVendorExtensionAssembly(Assembly assembly) { }
     }
 }

@@ -20,7 +20,7 @@ namespace Org.LLRP.LTK.LLRPV1
 
     public class LLRPClient
     {
-        public const int Port = 5084;
+        private const int Port = 5084;
         private TcpClient client;
         private StreamWriter writer;
         private int lastID;
@@ -115,14 +115,7 @@ namespace Org.LLRP.LTK.LLRPV1
                 msg_err = new MSG_ERROR_MESSAGE { MSG_ID = id, LLRPStatus = status };
                 return null;
             }
-            var response = new T { MSG_ID = id, LLRPStatus = status };
-            if (response is MSG_GET_ROSPECS_RESPONSE list)
-                list.ROSpec = f.Skip(3).Select(s => s.Split(':')).Select(s => new PARAM_ROSpec
-                {
-                    ROSpecID = uint.Parse(s[0]),
-                    CurrentState = (ENUM_ROSpecState)Enum.Parse(typeof(ENUM_ROSpecState), s[1]),
-                }).ToArray();
-            return response;
+            return new T { MSG_ID = id, LLRPStatus = status };
         }
 
         public MSG_ADD_ROSPEC_RESPONSE ADD_ROSPEC(MSG_ADD_ROSPEC msg, out MSG_ERROR_MESSAGE msg_err, int time_out)

@@ -6,27 +6,19 @@ using Org.LLRP.LTK.LLRPV1.DataType;
 
 namespace Org.LLRP.LTK.LLRPV1
 {
-    public enum ENUM_ConnectionAttemptStatusType
-    {
-        Success = 0,
-        Failed_A_Reader_Initiated_Connection_Already_Exists = 1,
-        Failed_A_Client_Initiated_Connection_Already_Exists = 2,
-        Failed_Reason_Other_Than_A_Connection_Already_Exists = 3,
-        Another_Connection_Attempted = 4,
-    }
+    public enum ENUM_ConnectionAttemptStatusType { Success = 0, Failed_Reason_Other_Than_A_Connection_Already_Exists = 3 }
 
     public enum ENUM_NotificationEventType
     {
-        Upon_Hopping_To_Next_Channel = 0, GPI_Event = 1, ROSpec_Event = 2, Report_Buffer_Fill_Warning = 3,
-        Reader_Exception_Event = 4, RFSurvey_Event = 5, AISpec_Event = 6, AISpec_Event_With_Details = 7, Antenna_Event = 8,
+        GPI_Event = 1, ROSpec_Event = 2, Reader_Exception_Event = 4, RFSurvey_Event = 5, AISpec_Event = 6, Antenna_Event = 8,
     }
 
-    public enum ENUM_ROSpecState { Disabled = 0, Inactive = 1, Active = 2 }
-    public enum ENUM_ROSpecStartTriggerType { Null = 0, Immediate = 1, Periodic = 2, GPI = 3 }
-    public enum ENUM_ROSpecStopTriggerType { Null = 0, Duration = 1, GPI_With_Timeout = 2 }
-    public enum ENUM_ROReportTriggerType { None = 0, Upon_N_Tags_Or_End_Of_AISpec = 1, Upon_N_Tags_Or_End_Of_ROSpec = 2 }
-    public enum ENUM_AISpecStopTriggerType { Null = 0, Duration = 1, GPI_With_Timeout = 2, Tag_Observation = 3 }
-    public enum ENUM_AirProtocols { Unspecified = 0, EPCGlobalClass1Gen2 = 1 }
+    public enum ENUM_ROSpecState { Disabled = 0 }
+    public enum ENUM_ROSpecStartTriggerType { GPI = 3 }
+    public enum ENUM_ROSpecStopTriggerType { Duration = 1, GPI_With_Timeout = 2 }
+    public enum ENUM_ROReportTriggerType { Upon_N_Tags_Or_End_Of_ROSpec = 2 }
+    public enum ENUM_AISpecStopTriggerType { Null = 0 }
+    public enum ENUM_AirProtocols { EPCGlobalClass1Gen2 = 1 }
 
     public class PARAM_EventNotificationState { public ENUM_NotificationEventType EventType; public bool NotificationState; }
     public class PARAM_ReaderEventNotificationSpec { public PARAM_EventNotificationState[] EventNotificationState; }
@@ -103,7 +95,7 @@ namespace Org.LLRP.LTK.LLRPV1
     public class MSG_START_ROSPEC : LLRPMessage { public uint ROSpecID; }
     public class MSG_START_ROSPEC_RESPONSE : LLRPMessage { }
     public class MSG_GET_ROSPECS : LLRPMessage { }
-    public class MSG_GET_ROSPECS_RESPONSE : LLRPMessage { public PARAM_ROSpec[] ROSpec; }
+    public class MSG_GET_ROSPECS_RESPONSE : LLRPMessage { }
     public class MSG_SET_READER_CONFIG : LLRPMessage { public PARAM_ReaderEventNotificationSpec ReaderEventNotificationSpec; public PARAM_GPOWriteData[] GPOWriteData; }
     public class MSG_SET_READER_CONFIG_RESPONSE : LLRPMessage { }
     public class MSG_GET_READER_CONFIG : LLRPMessage { }

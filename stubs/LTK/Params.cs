@@ -10,15 +10,9 @@ namespace Org.LLRP.LTK.LLRPV1
     public enum ENUM_StatusCode
     {
         M_Success = 0,
-        M_ParameterError = 100,
         M_FieldError = 101,
-        M_UnexpectedParameter = 102,
-        M_MissingParameter = 103,
         M_UnsupportedMessage = 109,
-        R_DeviceError = 401,
     }
-
-    public enum ENUM_C1G2TruncateAction { Unspecified = 0, Do_Not_Truncate = 1, Truncate = 2 }
 
     public class PARAM_LLRPStatus : Parameter
     {
@@ -140,7 +134,6 @@ namespace Org.LLRP.LTK.LLRPV1
 
     public class PARAM_C1G2Filter : Parameter
     {
-        public ENUM_C1G2TruncateAction T;
         public PARAM_C1G2TagInventoryMask C1G2TagInventoryMask;
 
         public PARAM_C1G2Filter() { typeID = 331; }
@@ -148,8 +141,7 @@ namespace Org.LLRP.LTK.LLRPV1
         public override void AppendToBitArray(AutoGrowingBitArray bArr)
         {
             int start = BeginTlv(bArr, typeID);
-            Util.AppendObjToBitArray(T, 2, bArr);
-            bArr.Length += 6;
+            bArr.Length += 8;   // T (truncate action, left unspecified) and reserved bits
             C1G2TagInventoryMask?.AppendToBitArray(bArr);
             EndTlv(bArr, start);
         }
@@ -159,19 +151,19 @@ namespace Org.LLRP.LTK.LLRPV1
             int end = ReadTlv(ref bit_array, ref cursor, length, 331);
             if (end < 0)
                 return null;
-            var p = new PARAM_C1G2Filter { T = (ENUM_C1G2TruncateAction)Util.CalculateVal(ref bit_array, ref cursor, 2) };
-            cursor += 6;
+            var p = new PARAM_C1G2Filter();
+            cursor += 8;
             p.C1G2TagInventoryMask = PARAM_C1G2TagInventoryMask.FromBitArray(ref bit_array, ref cursor, end);
             cursor = end;
             return p;
         }
 
         public override string ToString() =>
-            "<C1G2Filter>\r\n  <T>" + T + "</T>\r\n" + (C1G2TagInventoryMask == null ? "" : Util.Indent(C1G2TagInventoryMask.ToString())) + "</C1G2Filter>\r\n";
+            "<C1G2Filter>\r\n" + (C1G2TagInventoryMask == null ? "" : Util.Indent(C1G2TagInventoryMask.ToString())) + "</C1G2Filter>\r\n";
 
         public static PARAM_C1G2Filter FromXmlNode(XmlNode node)
         {
-            var p = new PARAM_C1G2Filter { T = (ENUM_C1G2TruncateAction)Enum.Parse(typeof(ENUM_C1G2TruncateAction), XmlUtil.GetNodeValue(node, "T")) };
+            var p = new PARAM_C1G2Filter();
             XmlNodeList mask = XmlUtil.GetXmlNodes(node, "C1G2TagInventoryMask", null);
             if (mask.Count > 0)
                 p.C1G2TagInventoryMask = PARAM_C1G2TagInventoryMask.FromXmlNode(mask[0]);

@@ -57,7 +57,7 @@ namespace Impinj.OctaneSdk
 
     public class ImpinjReader
     {
-        public const int Port = 5084;
+        private const int Port = 5084;
         private TcpClient client;
         private StreamWriter writer;
         private Settings settings = new Settings();
@@ -68,6 +68,7 @@ namespace Impinj.OctaneSdk
 
         public void Connect(string address)
         {
+            Disconnect();
             try
             {
                 client = new TcpClient(address, Port);

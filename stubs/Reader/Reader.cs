@@ -1,16 +1,16 @@
 // Stand-in for an RFID reader (a device): a plain program listening on 127.0.0.1.
-//   mono Reader.exe TAGS-FILE [--port 5084] [--telnet 23] [--name ReaderStandIn]
+//   mono Reader.exe TAGS-FILE
 // TAGS-FILE holds one read a line: the EPC in hex and the antenna number. While reading is on, the
 // reader sends each read once, one every 200 ms, with its current time.
-// Reader port, a line protocol for both client stand-ins:
+// Reader port 5084, a line protocol for both client stand-ins:
 //   stubs/OctaneSdk sends START / STOP: reading is on between them, on every antenna.
 //   stubs/LTK's LLRPClient sends requests (see LLRPClient.cs): the reader keeps ROSpecs by id
 //   (Disabled, Inactive, Active); reading is on while one is Active, on the antennas its AISpec
 //   lists, until its stop timeout. A request it refuses (an unknown id, a wrong state) is answered
 //   with an error status; a message it does not know, with an error message.
 //   Reads go out as "REPORT epc antenna microseconds-since-the-Unix-epoch".
-// Telnet port: login and password prompts, a '>' prompt, "show system summary" and
-// "config system time HH:MM:SS". Its sysName is its own name (--name), never a product's.
+// Telnet port 23: login and password prompts, a '>' prompt, "show system summary" and
+// "config system time HH:MM:SS". Its sysName is always ReaderStandIn.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -33,13 +33,13 @@ namespace ReaderStandIn
         static readonly Dictionary<uint, ROSpec> rospecs = new Dictionary<uint, ROSpec>();
         static readonly List<Client> clients = new List<Client>();
         static TimeSpan clockOffset = TimeSpan.Zero;
-        static string name = "ReaderStandIn";
+        const string name = "ReaderStandIn";
 
         public static int Main(string[] args)
         {
             if (args.Length < 1)
             {
-                Console.Error.WriteLine("usage: Reader.exe TAGS-FILE [--port 5084] [--telnet 23] [--name ReaderStandIn]");
+                Console.Error.WriteLine("usage: Reader.exe TAGS-FILE");
                 return 2;
             }
             foreach (string line in File.ReadAllLines(args[0]))
@@ -48,11 +48,8 @@ namespace ReaderStandIn
                 if (f.Length >= 2)
                     reads.Add(f);
             }
-            int i = Array.IndexOf(args, "--name");
-            if (i > 0 && i + 1 < args.Length)
-                name = args[i + 1];
-            Listen(Option(args, "--port", 5084), Serve);
-            Listen(Option(args, "--telnet", 23), Telnet);
+            Listen(5084, Serve);
+            Listen(23, Telnet);
             Console.WriteLine("reader: {0} reads", reads.Count);
             while (true)
             {
@@ -61,15 +58,10 @@ namespace ReaderStandIn
             }
         }
 
-        static int Option(string[] args, string option, int value)
-        {
-            int i = Array.IndexOf(args, option);
-            return i >= 0 && i + 1 < args.Length ? int.Parse(args[i + 1]) : value;
-        }
-
         static void Listen(int port, Action<TcpClient> serve)
         {
             var listener = new TcpListener(IPAddress.Loopback, port);
+            listener.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);   // a reader started right after another
             listener.Start();
             Console.WriteLine("reader: listening on port {0}", port);
             new Thread(() =>

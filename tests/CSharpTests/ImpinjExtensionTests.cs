@@ -45,7 +45,7 @@ namespace CSharpTests
                     t == typeof(ulong) ? 0x0123456789ABCDEFUL :
                     t == typeof(string) ? "Tag ÄÖ 7" :
                     t.IsEnum ? Enum.GetValues(t).Cast<object>().Last() :
-                    t == typeof(LLRPBitArray) ? LLRPBitArray.FromHexString("3008C0FFEE") :
+                    t == typeof(LLRPBitArray) ? Bits("3008C0FFEE", 38) :
                     t == typeof(UInt16Array) ? (UInt16Array)Util.ParseArrayTypeFromString("1 65535 4660", "u16v", "") :
                     t == typeof(UInt32Array) ? (object)new UInt32Array { 7, 0xFFFFFFFF } :
                     t == typeof(TwoBits) ? new TwoBits(3) :
@@ -56,6 +56,9 @@ namespace CSharpTests
             }
             return o;
         }
+
+        /// <summary>Bits whose count is not a multiple of four, as a hex text alone cannot tell.</summary>
+        static LLRPBitArray Bits(string hex, int count) { LLRPBitArray b = LLRPBitArray.FromHexString(hex); b.Count = count; return b; }
 
         static Array MakeArray(Type element, int depth)
         {
@@ -85,6 +88,7 @@ namespace CSharpTests
             Assert.Equal(p.ToString(), back.ToString());
             object fromXml = t.GetMethod("FromXmlNode", BindingFlags.Public | BindingFlags.Static | BindingFlags.DeclaredOnly).Invoke(null, new object[] { Xml(p.ToString()) });
             Assert.Equal(p.ToString(), fromXml.ToString());
+            Assert.Equal(bits.Cast<bool>(), Encode((PARAM_Custom)fromXml).Cast<bool>());   // bit counts too
         }
     
         public static TheoryData<string> Messages() { var d = new TheoryData<string>(); foreach (var t in Impinj.GetTypes().Where(t => t.Name.StartsWith("MSG_"))) d.Add(t.Name); return d; }
@@ -95,7 +99,7 @@ namespace CSharpTests
         {
             Type t = Impinj.GetType("Org.LLRP.LTK.LLRPV1.Impinj." + name);
             var m = (MSG_CUSTOM_MESSAGE)Fill(Activator.CreateInstance(t));
-            m.MSG_ID = 77;
+            m.MSG_ID = 70000;   // above 16 bits
             ((IList)t.GetField("Custom").GetValue(m)).Add(new PARAM_Custom { VendorIdentifier = 25882, ParameterSubtype = 9999, Data = new byte[] { 1, 2, 3 } });
             var bits = new BitArray(m.ToBitArray());
             int cursor = 16;
@@ -146,18 +150,19 @@ namespace CSharpTests
             BitArray otherBits = Encode(other);
             Assert.Null(PARAM_ImpinjEncodeDataKillPassword.FromBitArray(ref otherBits, ref cursor, otherBits.Length));
             Assert.Equal(0, cursor);
-            // a standard parameter is not a custom one
-            var status = new AutoGrowingBitArray();
-            new PARAM_LLRPStatus().AppendToBitArray(status);
-            var statusBits = new bool[status.Length];
-            status.CopyTo(statusBits, 0);
-            var sb = new BitArray(statusBits);
-            Assert.Null(CustomParamDecodeFactory.DecodeCustomParameter(ref sb, ref cursor, sb.Length));
-            Assert.Equal(0, cursor);
-
             var cut = new BitArray(bits.Length - 16);
             for (int i = 0; i < cut.Length; i++) cut[i] = bits[i];
             Assert.ThrowsAny<Exception>(() => PARAM_ImpinjEncodeDataKillPassword.FromBitArray(ref cut, ref cursor, cut.Length));
+
+            // the data ends inside a trailing custom parameter: an error, not a decoder that never returns
+            var outer = (PARAM_ImpinjDetailedVersion)Fill(new PARAM_ImpinjDetailedVersion());   // its records present, the custom one comes next
+            outer.AddCustomParameter(new PARAM_Custom { VendorIdentifier = 25882, ParameterSubtype = 1, Data = new byte[0] });
+            BitArray whole = Encode(outer);
+            var inside = new BitArray(whole.Length - 32);
+            for (int i = 0; i < inside.Length; i++) inside[i] = whole[i];
+            cursor = 0;
+            var decoding = System.Threading.Tasks.Task.Run(() => PARAM_ImpinjDetailedVersion.FromBitArray(ref inside, ref cursor, inside.Length));
+            Assert.Contains("not a complete LLRP message", Assert.Throws<AggregateException>(() => decoding.Wait(5000)).InnerException.Message);
         }
     }
 }

@@ -27,7 +27,7 @@ namespace CSharpTests
             // PostMessage sends are heard here on a port of the test's own
             Messages = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0));
             Environment.SetEnvironmentVariable("EXTIME_PORT", ((IPEndPoint)Messages.Client.LocalEndPoint).Port.ToString());
-            ExTime = Process.Start(new ProcessStartInfo(Path.Combine(Root, "stubs/ExTime/bin/ExTime")) { UseShellExecute = false, RedirectStandardOutput = true, EnvironmentVariables = { ["EXTIME_PORT"] = "1" } });
+            ExTime = Process.Start(new ProcessStartInfo(Path.Combine(Root, "stubs/ExTime/bin/ExTime")) { UseShellExecute = false, RedirectStandardOutput = true, EnvironmentVariables = { ["EXTIME_PORT"] = "0" } });
             Messages.Client.ReceiveTimeout = 2000;
         }
 
@@ -144,8 +144,8 @@ namespace CSharpTests
         public void ReaderReadsAreForwardedUntilStop()
         {
             File.WriteAllText("ImpinjListener.ini", "[Impinj]\nIP=127.0.0.1\naikakanavat=ABCD\nrutiini=1\n");
-            File.WriteAllText("tags.txt", "000000000000000000000065 1\n0000000000000000000000C8 2\n000000000000000000000065 1\n00000000000000000000012C 3\n000000000000000000000190 4\n");
-            var reader = Process.Start(new ProcessStartInfo("mono", Path.Combine(ExTimeFixture.Root, "stubs/Reader/bin/Debug/net48/Reader.exe") + " tags.txt --telnet 0") { UseShellExecute = false, RedirectStandardOutput = true });
+            File.WriteAllText("tags.txt", "000000000000000000000065 1\n0000000000000000000000C8 2\n000000000000000000000065 1\n00000000000000000000012C 3\n");
+            var reader = Process.Start(new ProcessStartInfo("mono", Path.Combine(ExTimeFixture.Root, "stubs/Reader/bin/Debug/net48/Reader.exe") + " tags.txt") { UseShellExecute = false, RedirectStandardOutput = true });
             try
             {
                 reader.StandardOutput.ReadLine();   // listening
@@ -160,6 +160,8 @@ namespace CSharpTests
                     Assert.Equal("32894 66 200", extime.Next());
                     Assert.Equal("32894 67 300", extime.Next());
                     OctaneSdkUseCases.Program.Lukijan_lopetus();
+                    var stopped = System.Threading.Tasks.Task.Run(() => { for (string l; (l = reader.StandardOutput.ReadLine()) != null; ) if (l == "reader: STOP") return true; return false; });
+                    Assert.True(stopped.Wait(5000) && stopped.Result, "the reader never got STOP");
                     Assert.Throws<SocketException>(() => extime.Next());
                 }
             }

@@ -133,7 +133,7 @@ Friend Class Lector
 
     Public Sub New(ByVal ParamArray lecturas As String())
         File.WriteAllLines("tags.txt", lecturas)
-        Dim inicio As New ProcessStartInfo("mono", """" & Path.Combine(Raiz, "stubs/Reader/bin/Debug/net48/Reader.exe") & """ tags.txt --telnet 0")
+        Dim inicio As New ProcessStartInfo("mono", """" & Path.Combine(Raiz, "stubs/Reader/bin/Debug/net48/Reader.exe") & """ tags.txt")
         inicio.UseShellExecute = False
         inicio.RedirectStandardOutput = True
         proceso = Process.Start(inicio)
