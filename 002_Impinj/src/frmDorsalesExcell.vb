@@ -21,7 +21,7 @@ Public Class frmDorsalesExcell
             Do While NumeroDeDorsales < MAXDORSALES
                 chip = o_Hoja.Cells(fila, 1).Value
                 If chip Is Nothing OrElse CStr(chip) = "" Then Exit Do
-                tablaDorsales(NumeroDeDorsales).tag = CStr(chip)
+                tablaDorsales(NumeroDeDorsales).tag = Strings.Right("000000" & CStr(chip), 6)
                 tablaDorsales(NumeroDeDorsales).dorsal = Format(Val(CStr(o_Hoja.Cells(fila, 2).Value)), "000000")
                 NumeroDeDorsales = NumeroDeDorsales + 1
                 fila = fila + 1

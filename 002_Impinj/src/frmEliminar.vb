@@ -24,6 +24,7 @@ Public Class frmEliminar
                         ParticipanteTE(q).tag = ParticipanteTE(NumeroDeParticipantesTE - 1).tag
                         ParticipanteTE(q).tiempo = ParticipanteTE(NumeroDeParticipantesTE - 1).tiempo
                         ParticipanteTE(q).antena = ParticipanteTE(NumeroDeParticipantesTE - 1).antena
+                        ParticipanteTE(q).vuelta = ParticipanteTE(NumeroDeParticipantesTE - 1).vuelta
 
                         ' Only the first matching tag is removed; any duplicates stay.
                         Exit For

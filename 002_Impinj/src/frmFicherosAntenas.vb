@@ -3,7 +3,7 @@ Public Class frmFicherosAntenas
     Private Sub frmFicherosAntenas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             lstFicheros.Items.Clear()
-            lstFicheros.Items.AddRange(CrearFicherosPor("ANTENA_", Function(i) Format(Val(ParticipanteTE(i).antena), "00")).ToArray())
+            CrearFicherosPor("ANTENA_", False, lstFicheros)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try

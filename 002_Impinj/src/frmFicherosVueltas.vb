@@ -3,7 +3,7 @@ Public Class frmFicherosVueltas
     Private Sub frmFicherosVueltas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             lstFicheros.Items.Clear()
-            lstFicheros.Items.AddRange(CrearFicherosPor("VUELTA_", Function(i) Format(ParticipanteTE(i).vuelta, "00")).ToArray())
+            CrearFicherosPor("VUELTA_", True, lstFicheros)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try

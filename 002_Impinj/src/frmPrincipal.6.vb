@@ -252,9 +252,9 @@ Partial Public Class frmPrincipal
             While objetoleer.EndOfStream = False
                 linea = objetoleer.ReadLine
                 ' Val reads the number from characters 11 to 26 and stops at the first non-numeric
-                ' character, giving 0 if there is none. Mid gives an empty string when the line is
-                ' shorter than the start position.
-                ParticipanteTE(i).tag = Val(Mid(linea, 11, 16))
+                ' character, giving 0 if there is none; the table keeps it as six characters. Mid gives
+                ' an empty string when the line is shorter than the start position.
+                ParticipanteTE(i).tag = Format(Val(Mid(linea, 11, 16)), "000000")
                 ' The time is characters 31 to 42 of the line.
                 ParticipanteTE(i).tiempo = Mid(linea, 31, 12)
                 i = i + 1

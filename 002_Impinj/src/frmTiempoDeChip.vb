@@ -23,8 +23,8 @@ Public Class frmTiempoDeChip
             If TiempoDeTag = "00:00:00.000" Then
                 MsgBox("Tiempo de chip no válido", MsgBoxStyle.Critical)
             Else
-                frmPrincipal.lblHoraInicio.Text = HoraInicio
                 frmPrincipal.calculo_tiempo_chip()
+                frmPrincipal.lblHoraInicio.Text = HoraInicio
                 frmPrincipal.redibujo_datos()
                 Me.Close()
             End If

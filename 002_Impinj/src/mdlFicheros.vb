@@ -1,29 +1,34 @@
 Module mdlFicheros
 
     ''' <summary>
-    ''' Writes the runners of the table into one results file per value of clave (an antenna, a
-    ''' lap), named prefijo and that value, in the line layout of GenerarFicheroResultados with
-    ''' the position counted within each file. Returns the files written.
+    ''' Writes the table into one results file per antenna, or per lap when porVuelta is True,
+    ''' in the layout of GenerarFicheroResultados, counting positions within each file; lists
+    ''' the files in lista.
     ''' </summary>
-    Public Function CrearFicherosPor(ByVal prefijo As String, ByVal clave As Func(Of Integer, String)) As List(Of String)
-        Dim ficheros As New List(Of String)
-        Dim posiciones As New Dictionary(Of String, Integer)
-        Dim i As Integer
-        Dim valor, nombre, salida As String
+    Public Sub CrearFicherosPor(ByVal prefijo As String, ByVal porVuelta As Boolean, ByVal lista As ListBox)
+        Dim i, j, posicion As Integer
+        Dim nombre As String
 
         For i = 0 To NumeroDeParticipantesTE - 1
-            valor = clave(i)
-            nombre = My.Computer.FileSystem.CurrentDirectory & "\" & prefijo & valor & ".txt"
-            If Not posiciones.ContainsKey(valor) Then
-                posiciones(valor) = 0
-                ficheros.Add(nombre)
+            nombre = My.Computer.FileSystem.CurrentDirectory & "\" & prefijo & ValorFichero(i, porVuelta) & ".txt"
+            posicion = 0
+            For j = 0 To i
+                If ValorFichero(j, porVuelta) = ValorFichero(i, porVuelta) Then posicion = posicion + 1
+            Next
+            If posicion = 1 Then
                 My.Computer.FileSystem.WriteAllText(nombre, "", False)
+                lista.Items.Add(nombre)
             End If
-            posiciones(valor) = posiciones(valor) + 1
-            salida = Format(posiciones(valor), "000000") & vbTab & "21" & vbTab & Format(Val(ParticipanteTE(i).tag), "0000000000000000") & vbTab & Format(Val(ParticipanteTE(i).antena), "00") & vbTab & ParticipanteTE(i).tiempo & vbCrLf
-            My.Computer.FileSystem.WriteAllText(nombre, salida, True)
+            My.Computer.FileSystem.WriteAllText(nombre, Format(posicion, "000000") & vbTab & "21" & vbTab & Format(Val(ParticipanteTE(i).tag), "0000000000000000") & vbTab & Format(Val(ParticipanteTE(i).antena), "00") & vbTab & ParticipanteTE(i).tiempo & vbCrLf, True)
         Next
-        Return ficheros
+    End Sub
+
+    Private Function ValorFichero(ByVal i As Integer, ByVal porVuelta As Boolean) As String
+        If porVuelta = True Then
+            ValorFichero = Format(ParticipanteTE(i).vuelta, "00")
+        Else
+            ValorFichero = Format(Val(ParticipanteTE(i).antena), "00")
+        End If
     End Function
 
 End Module

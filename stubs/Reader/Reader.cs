@@ -61,7 +61,6 @@ namespace ReaderStandIn
         static void Listen(int port, Action<TcpClient> serve)
         {
             var listener = new TcpListener(IPAddress.Loopback, port);
-            listener.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, true);   // a reader started right after another
             listener.Start();
             Console.WriteLine("reader: listening on port {0}", port);
             new Thread(() =>

@@ -19,10 +19,6 @@ Friend Module Ayudas
         Return objeto.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(objeto, args)
     End Function
 
-    Friend Sub Pulsar(ByVal objeto As Object, ByVal manejador As String)
-        Llamar(objeto, manejador, objeto, EventArgs.Empty)
-    End Sub
-
     ''' <summary>
     ''' Runs accion, answering each message box with respuesta and handing every other modal form
     ''' to dialogo (which must close it); returns the texts of the message boxes.

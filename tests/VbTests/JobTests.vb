@@ -36,7 +36,7 @@ Public Class JobTests
             Assert.True(lector.Visto("ENABLE_ROSPEC 3 1"))
 
             ' T3: the old results are copied aside, each tick starts the ROSpec, reads become lines
-            HoraInicio = Format(DateTime.Now.AddMinutes(-1), "HH:mm:ss")
+            HoraInicio = Format(DateTime.UtcNow.AddMinutes(-1), "HH:mm:ss")   ' the reader stand-in's clock, not synchronised here
             f.btnInicio.PerformClick()
             Assert.Single(Directory.GetFiles(".", "RESULTADOS_*.txt"))
             Assert.True(Esperar(Function() f.lstLista.Items.Count = 3))
@@ -109,12 +109,14 @@ Public Class JobTests
         Assert.Equal({"Dato no válido"}, Responder(DialogResult.OK, Sub() f.cmdInsertar.PerformClick()))
         Assert.Equal(2, NumeroDeParticipantesTE)
 
-        ' T7: the runner goes, into ELIMINADOS.txt
+        ' T7: the runner goes, into ELIMINADOS.txt; the entry moved into its place keeps its lap
+        Corredor("000007", "01:20:00.000", "00", 2)
         f.txtCorredor.Text = "42"
         f.cmdEliminar.PerformClick()
         Global.Impinj.My.MyProject.Forms.frmEliminar.cmbAceptar.PerformClick()
-        Assert.Equal(1, NumeroDeParticipantesTE)
+        Assert.Equal(2, NumeroDeParticipantesTE)
         Assert.Equal("000007", ParticipanteTE(0).tag)
+        Assert.Equal(2, ParticipanteTE(1).vuelta)
         Assert.StartsWith("000000" & vbTab & "21" & vbTab & "0000000000000042" & vbTab & "00" & vbTab, File.ReadAllText("ELIMINADOS.txt"))
     End Sub
 
@@ -137,8 +139,9 @@ Public Class JobTests
         f.TiempoDeCompeticiónToolStripMenuItem.PerformClick()
         hora = Global.Impinj.My.MyProject.Forms.frmHoraInicio
         hora.txtHora.Text = "00:30:00"
+        Dim antes As String = TimeString
         hora.cmdAceptar.PerformClick()
-        Assert.Equal(f.restaTiemposSinMs(TimeString, "00:30:00"), HoraInicio)
+        Assert.Contains(HoraInicio, {f.restaTiemposSinMs(antes, "00:30:00"), f.restaTiemposSinMs(TimeString, "00:30:00")})
 
         ' the control chip's true time moves the start and every runner
         HoraInicio = "10:00:00"
@@ -151,6 +154,7 @@ Public Class JobTests
         chip.txtMilesima.Text = "500"
         chip.cmdAceptar.PerformClick()
         Assert.Equal("09:59:50", HoraInicio)
+        Assert.Equal("09:59:50", f.lblHoraInicio.Text)
         Assert.Equal("00:09:10.500", ParticipanteTE(0).tiempo)
     End Sub
 
@@ -199,9 +203,13 @@ Public Class JobTests
         NumeroDeParticipantesTE = 0
         f.ToolStripMenuItem5.PerformClick()
         Assert.Equal(2, NumeroDeParticipantesTE)
-        Assert.Equal("101", ParticipanteTE(0).tag)
+        Assert.Equal("000101", ParticipanteTE(0).tag)
         Assert.Equal("00:20:00.000", ParticipanteTE(1).tiempo)
         Assert.Equal(2, f.lstLista.Items.Count)
+        ' a restored runner read again is the same runner
+        HoraInicio = "10:00:00"
+        f.genero_tabla_entrada(Epc("000101"), "10:30:00.000", 1)
+        Assert.Equal(2, NumeroDeParticipantesTE)
 
         ' T23: exit writes the results and closes the window
         File.Delete("RESULTADOS.txt")
@@ -252,8 +260,10 @@ Public Class JobTests
             Dim hoja = libro.CreateSheet(HOJA_EXCEL)
             hoja.CreateRow(0).CreateCell(0).SetCellValue("000101")
             hoja.GetRow(0).CreateCell(1).SetCellValue(7)
-            hoja.CreateRow(1).CreateCell(0).SetCellValue("000202")
+            hoja.CreateRow(1).CreateCell(0).SetCellValue(202)   ' chips typed as numbers
             hoja.GetRow(1).CreateCell(1).SetCellValue("8")
+            hoja.CreateRow(2).CreateCell(0).SetCellValue(2020)
+            hoja.GetRow(2).CreateCell(1).SetCellValue(9)
             Using fichero = File.Create(FICHERO_DORSALES)
                 libro.Write(fichero)
             End Using
@@ -264,12 +274,14 @@ Public Class JobTests
                       dorsales.cmdImportar.PerformClick()
                       dorsales.Close()
                   End Sub)
-        Assert.Equal(2, NumeroDeDorsales)
+        Assert.Equal(3, NumeroDeDorsales)
         Assert.Equal("000008", tablaDorsales(1).dorsal)
         f.genero_tabla_entrada(Epc("000101"), "10:00:10.000", 1)
         f.genero_tabla_entrada(Epc("000303"), "10:00:11.000", 1)
-        Assert.Equal(1, NumeroDeParticipantesTE)
+        f.genero_tabla_entrada(Epc("002020"), "10:00:11.500", 1)
+        Assert.Equal(2, NumeroDeParticipantesTE)
         Assert.Equal("000007", ParticipanteTE(0).tag)
+        Assert.Equal("000009", ParticipanteTE(1).tag)
 
         ' T15: another filter lets its tags in
         f.FiltrosToolStripMenuItem.PerformClick()
@@ -279,7 +291,7 @@ Public Class JobTests
         filtro.cmdAceptar.PerformClick()
         Assert.Equal(2, NumeroDeFiltros)
         f.genero_tabla_entrada(Epc("000202", "3008"), "10:00:12.000", 2)
-        Assert.Equal("000008", ParticipanteTE(1).tag)
+        Assert.Equal("000008", ParticipanteTE(2).tag)
     End Sub
 
     <Fact>
@@ -293,8 +305,9 @@ Public Class JobTests
         ' T17: what ConectToServer sends once the reader check has passed
         Dim hora As String = TimeString
         f.EnviarDatos()
+        Dim despues As String = TimeString
         Assert.True(Esperar(Function() device.Lineas.Count = 3))
-        Assert.Equal(SINCRONIZAR & hora, device.Lineas(2))
+        Assert.Contains(device.Lineas(2), {SINCRONIZAR & hora, SINCRONIZAR & despues})
     End Sub
 
     <Fact>
@@ -353,6 +366,8 @@ Public Class JobTests
         Dim datos As frmDatosParticipante = Global.Impinj.My.MyProject.Forms.frmDatosParticipante
         Assert.Equal("Dorsal: 000202", datos.lblTag.Text)
         Assert.Equal("Tiempo: 00:11:00.000", datos.lblTiempo.Text)
+        f.lstLista.SelectedIndex = 0   ' with the window open
+        Assert.Equal("Dorsal: 000101", datos.lblTag.Text)
 
         ' T22: about
         f.AcercaDeToolStripMenuItem.PerformClick()

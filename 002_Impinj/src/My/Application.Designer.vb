@@ -1,3 +1,7 @@
+Option Strict On
+Option Explicit On
+
+
 Namespace My
 
     'NOTE: This file is auto-generated; do not modify it directly.  To make changes,
