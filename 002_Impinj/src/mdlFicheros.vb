@@ -7,13 +7,14 @@ Module mdlFicheros
     ''' </summary>
     Public Sub CrearFicherosPor(ByVal prefijo As String, ByVal porVuelta As Boolean, ByVal lista As ListBox)
         Dim i, j, posicion As Integer
-        Dim nombre As String
+        Dim nombre, valor As String
 
         For i = 0 To NumeroDeParticipantesTE - 1
-            nombre = My.Computer.FileSystem.CurrentDirectory & "\" & prefijo & ValorFichero(i, porVuelta) & ".txt"
+            valor = ValorFichero(i, porVuelta)
+            nombre = My.Computer.FileSystem.CurrentDirectory & "\" & prefijo & valor & ".txt"
             posicion = 0
             For j = 0 To i
-                If ValorFichero(j, porVuelta) = ValorFichero(i, porVuelta) Then posicion = posicion + 1
+                If ValorFichero(j, porVuelta) = valor Then posicion = posicion + 1
             Next
             If posicion = 1 Then
                 My.Computer.FileSystem.WriteAllText(nombre, "", False)

@@ -181,12 +181,13 @@ namespace Org.LLRP.LTK.LLRPV1
             cursor += 6;
             bool custom = Util.CalculateVal(ref bit_array, ref cursor, 10) == 1023;
             int end = start + 8 * (int)Util.CalculateVal(ref bit_array, ref cursor, 16);
-            cursor = start;
             if (!custom)
+            {
+                cursor = start;
                 return null;
+            }
             if (end > length || end < start + 96)
                 throw new Exception("Input data is not a complete LLRP message");
-            cursor += 32;
             var id = Tuple.Create((uint)Util.CalculateVal(ref bit_array, ref cursor, 32), (uint)Util.CalculateVal(ref bit_array, ref cursor, 32));
             cursor = start;
             Type t;

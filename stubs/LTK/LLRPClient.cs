@@ -3,7 +3,7 @@
 //   request   NAME msgID args        (ADD_ROSPEC msgID rospecID state stopTimeoutMs antennas power,
 //                                      DELETE/ENABLE/DISABLE/START_ROSPEC msgID rospecID,
 //                                      GET_ROSPECS msgID, SET_READER_CONFIG msgID)
-//   answer    RESPONSE msgID statusCode [description | rospecID:state ...]  or  ERROR msgID statusCode description
+//   answer    RESPONSE msgID statusCode [description]  or  ERROR msgID statusCode description
 //   report    REPORT epcHex antenna firstSeenMicrosecondsSinceTheUnixEpoch
 using System;
 using System.Collections.Generic;

@@ -171,7 +171,6 @@ namespace ReaderStandIn
                     r.ActiveUntil = DateTime.UtcNow.AddMilliseconds(r.StopAfterMs);
                     break;
                 case "GET_ROSPECS":
-                    return "RESPONSE " + id + " 0" + string.Concat(rospecs.Select(p => " " + p.Key + ":" + p.Value.State));
                 case "SET_READER_CONFIG":
                     break;
                 default:
