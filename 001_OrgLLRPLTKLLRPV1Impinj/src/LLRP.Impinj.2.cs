@@ -211,9 +211,9 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
       {
         int oldCursor = cursor;
         ICustom_Parameter param2 = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-        // A nested parameter this type will not accept ends the loop with the cursor restored, so
-        // those bits stay for the caller.
-        if (((param2 != null) && (cursor <= paramEnd)) && !param.AddCustomParameter(param2))
+        // Bits that are no custom parameter, one that overruns paramEnd, or one this type will not
+        // accept end the loop with the cursor restored, so those bits stay for the caller.
+        if (((param2 == null) || (cursor > paramEnd)) || !param.AddCustomParameter(param2))
         {
           cursor = oldCursor;
           break;
@@ -474,13 +474,13 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
       fieldLength = 8;
       Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref resolvedval, typeof(uint), (int)fieldLength);
       param.TagPopulationEstimationMode = (ENUM_ImpinjTagPopulationEstimationMode)((uint)resolvedval);
-      // Nested customs are read up to paramEnd, and the first one rejected has its cursor
-      // restored.
+      // Nested customs are read up to paramEnd, and the first one missing or rejected has its
+      // cursor restored.
       while (cursor < paramEnd)
       {
         int oldCursor = cursor;
         ICustom_Parameter param2 = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-        if (((param2 != null) && (cursor <= paramEnd)) && !param.AddCustomParameter(param2))
+        if (((param2 == null) || (cursor > paramEnd)) || !param.AddCustomParameter(param2))
         {
           cursor = oldCursor;
           break;

@@ -275,8 +275,8 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 // Custom Parameters
                 int duplicateCheckCursor = cursor;
                 ICustom_Parameter custom_param_tmp = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-                if (custom_param_tmp == null) { } //Nothing... Adding this because otherwise it was redundant with the last else-if
-                else if (cursor <= end_pos)
+                if (custom_param_tmp == null || cursor > end_pos) { cursor = duplicateCheckCursor; break; } // no custom parameter here, or one that overruns: left for the caller
+                else
                 {
                     // A refused extension is left undecoded: the cursor goes back to where it
                     // began so an enclosing parameter can read it.

@@ -318,8 +318,9 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             bytesLength = 16;
             Org.LLRP.LTK.LLRPV1.DataType.Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(System.UInt16), bytesLength);
             obj_v.LinkDownThreshold = (System.UInt16)obj;
-            // Whatever remains up to end_marker is read as nested custom parameters. A decoded
-            // parameter that runs past end_marker stops the loop.
+            // Whatever remains up to end_marker is read as nested custom parameters. Bits that are no
+            // custom parameter, or one that runs past end_marker, stop the loop with the cursor left
+            // before them.
             while(cursor < end_marker)
             {
                 int custom_cursor = cursor;
@@ -328,6 +329,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 {
                     if(cursor > end_marker)
                     {
+                        cursor = custom_cursor;
                         break;
                     }
                     // If a decoded parameter is not allowed here, the cursor is rewound to where
@@ -339,6 +341,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                         break;
                     } // end if
                 } // end if
+                else break;
             } // end while
             return obj_v;
         } // end FromBitArray
@@ -705,6 +708,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 {
                     if(cursor > end_marker)
                     {
+                        cursor = custom_cursor;
                         break;
                     }
                     // Rejecting a decoded child rewinds the cursor to its start and ends decoding
@@ -715,6 +719,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                         break;
                     } // end if
                 } // end if
+                else break;
             } // end while
             return obj_v;
         } // end FromBitArray

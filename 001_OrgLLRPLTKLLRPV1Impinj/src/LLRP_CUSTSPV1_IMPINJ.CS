@@ -295,7 +295,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 						int recdCursor = cursor;
 							ICustom_Parameter val =
 								CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-							if (val != null && cursor <= lenFollowingTLVText && !temp.AddCustomParameter(val))
+							if (val == null || cursor > lenFollowingTLVText || !temp.AddCustomParameter(val))
 							{
 								cursor = recdCursor;
 								break;
@@ -733,7 +733,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 						int recdCursor = cursor;
 							ICustom_Parameter customParam =
 								CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-							if (customParam != null && cursor <= lenFollowingTLVText && !temp.AddCustomParameter(customParam))
+							if (customParam == null || cursor > lenFollowingTLVText || !temp.AddCustomParameter(customParam))
 							{
 								cursor = recdCursor;
 								break;

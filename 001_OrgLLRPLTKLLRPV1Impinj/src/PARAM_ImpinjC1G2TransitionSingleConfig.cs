@@ -299,7 +299,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             {
                 var tmp_cursor_orig = cursor;
                 var custParam = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-                if (custParam != null && cursor <= param_end && !impinjC1G2TransitionSingleConfig.AddCustomParameter(custParam))
+                if (custParam == null || cursor > param_end || !impinjC1G2TransitionSingleConfig.AddCustomParameter(custParam))
                 {
                     cursor = tmp_cursor_orig;
                     break;

@@ -549,7 +549,8 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                     int pos = cursor;
                     ICustom_Parameter param = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
                     // A parameter that ends beyond endCursor is not added, since it would overrun
-                    // this parameter's declared length.
+                    // this parameter's declared length; it and bits that are no custom parameter
+                    // are left for the enclosing decoder.
                     if (param != null && cursor <= endCursor)
                     {
                         //The parameter is decoded, now add it to the Custom array.
@@ -562,6 +563,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                             break;
                         }
                     }
+                    else { cursor = pos; break; }
                 } //end of while
             }
 

@@ -394,14 +394,16 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 
                 if (custom_param != null)
                 {
-                    // A custom parameter that runs past endCursor is not added to this instance.
-                    if (cursor <= endCursor)
-                        if (temp_inst.AddCustomParameter(custom_param) == false)
-                        {
-                            cursor = start;
-                            break;
-                        }
+                    // A custom parameter that runs past endCursor is not added to this instance, and
+                    // is left for the caller.
+                    if (cursor > endCursor) { cursor = start; break; }
+                    if (temp_inst.AddCustomParameter(custom_param) == false)
+                    {
+                        cursor = start;
+                        break;
+                    }
                 }
+                else break;
             }
             return temp_inst;
         }

@@ -311,8 +311,8 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             int oldCursor = cursor;
 
             ICustom_Parameter CustomParam = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-            // A parameter that fails to decode, or that runs past the declared length, is skipped
-            // and the loop continues from the advanced cursor.
+            // A parameter that fails to decode, or that runs past the declared length, is left
+            // unread and ends the loop.
             if (CustomParam != null && cursor <= seconds_length)
             {
                if (!newParam.AddCustomParameter(CustomParam))
@@ -323,6 +323,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                   break;
                }
             }
+            else { cursor = oldCursor; break; }
          }
 
          return newParam;

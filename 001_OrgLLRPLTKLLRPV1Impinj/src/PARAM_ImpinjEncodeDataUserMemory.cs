@@ -373,6 +373,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                   break;
                }
             }
+            else { cursor = oldCursor; break; }
          }
 
          return newParam;

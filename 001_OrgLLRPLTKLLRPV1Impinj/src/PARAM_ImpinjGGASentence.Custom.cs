@@ -300,6 +300,7 @@ impinjggasentence.length = (ushort)Util.DetermineFieldLength(ref bit_array, ref 
                         break;
                     }                                                           
                 }
+                else break;
             }
 
             return impinjggasentence;

@@ -333,7 +333,8 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 				int prior_cursor = cursor;
 				ICustom_Parameter selected_param = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
 
-				// A sub-parameter that decoded but ran past this parameter's end is not kept.
+				// A sub-parameter that decoded but ran past this parameter's end is not kept, nor
+				// are bits that are no sub-parameter: both are left for the caller.
 				if (selected_param != null && cursor <= end)
 				{
                     // An unaccepted sub-parameter stops decoding with the cursor rewound to it,
@@ -345,9 +346,9 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
 						break;
 					}
 				}
+				else { cursor = prior_cursor; break; }
 
-                // Also ends the loop when the factory returned null without reaching end; if it
-                // returns null without moving the cursor, the loop repeats on the same bits.
+                // Also ends the loop once end is reached.
                 if (cursor >= end)
                     break;
 			}

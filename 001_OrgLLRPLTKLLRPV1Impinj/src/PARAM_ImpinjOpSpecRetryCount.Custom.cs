@@ -296,6 +296,7 @@ impinjopspecretrycount.length = (ushort)Util.DetermineFieldLength(ref bit_array,
                         break;
                     }                                                           
                 }
+                else break;
             }
 
             return impinjopspecretrycount;

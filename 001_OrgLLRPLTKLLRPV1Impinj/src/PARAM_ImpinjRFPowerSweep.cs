@@ -268,6 +268,7 @@ Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref val, typeof(UInt16), nu
                 }
                 else
                 {
+                    cursor = tempCursor;
                     break;
                 }
             }

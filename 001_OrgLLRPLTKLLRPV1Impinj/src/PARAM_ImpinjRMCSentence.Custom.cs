@@ -300,6 +300,7 @@ impinjrmcsentence.length = (ushort)Util.DetermineFieldLength(ref bit_array, ref 
                         break;
                     }                                                           
                 }
+                else break;
             }
 
             return impinjrmcsentence;

@@ -257,8 +257,9 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         param_inst.ImpinjTransitionSingleReporting = decoded_ImpinjTransitionSingleReporting;
       }
 
-      // Trailing bytes up to param_end are read as custom parameters. If one is not accepted, the
-      // cursor goes back to its start and decoding stops, leaving it for the enclosing parameter.
+      // Trailing bytes up to param_end are read as custom parameters. If one is missing, overruns or
+      // is not accepted, the cursor goes back to its start and decoding stops, leaving it for the
+      // enclosing parameter.
       while (cursor < param_end)
       {
         int old_cursor2 = cursor;
@@ -267,6 +268,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         {
           if (!param_inst.AddCustomParameter(decoded_custom) ) { cursor = old_cursor2;  break;  } // out of while loop
         }
+        else { cursor = old_cursor2; break; }
       }
       return param_inst;
     }

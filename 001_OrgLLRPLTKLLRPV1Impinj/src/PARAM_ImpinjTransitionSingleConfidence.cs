@@ -452,9 +452,8 @@ public class PARAM_ImpinjTransitionSingleConfidence : PARAM_Custom
       int curpos = cursor;
       ICustom_Parameter custom_param = CustomParamDecodeFactory.DecodeCustomParameter(
                  ref bit_array, ref cursor, length);
-      // A decode that runs past cbyte_end, or a null result, does not stop the loop; only a
-      // parameter refused by AddCustomParameter ends it early.
-      if (custom_param != null && cursor <= cbyte_end &&
+      // A decode that runs past cbyte_end, or a null result, ends it the same way.
+      if (custom_param == null || cursor > cbyte_end ||
 	  !t_PARAM_ImpinjTransitionSingleConfidence.AddCustomParameter(custom_param))
 	{
 	  // returh to the position prior to unsuccessful decoding

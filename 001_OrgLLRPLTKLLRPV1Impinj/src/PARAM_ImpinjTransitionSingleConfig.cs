@@ -278,8 +278,8 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
           throw new Exception("Input data is not a complete LLRP message");
       }
 
-      // Bytes left after the two fields are read as custom parameters. A rejected one rewinds and
-      // stops the loop.
+      // Bytes left after the two fields are read as custom parameters. A missing, overrunning or
+      // rejected one rewinds and stops the loop.
       while (cursor < param_end)
       {
         int old_cursor2 = cursor;
@@ -288,6 +288,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         {
           if (!param_inst.AddCustomParameter(decoded_custom) ) { cursor = old_cursor2;  break;  } // out of while loop
         }
+        else { cursor = old_cursor2; break; }
       }
       return param_inst;
     }

@@ -508,7 +508,7 @@ public class PARAM_ImpinjTransitionSingleReportData : PARAM_Custom
       int curpos = cursor;
       ICustom_Parameter custom_param = CustomParamDecodeFactory.DecodeCustomParameter(
                  ref bit_array, ref cursor, length);
-      if (custom_param != null && cursor <= cbyte_end &&
+      if (custom_param == null || cursor > cbyte_end ||
 	  !t_PARAM_ImpinjTransitionSingleReportData.AddCustomParameter(custom_param))
 	{
 	  // returh to the position prior to unsuccessful decoding

@@ -322,7 +322,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             {
                 var tmp_cursor_orig = cursor;
                 var custParam = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-                if (custParam != null && cursor <= param_end && !impinjTransitionSingleReporting.AddCustomParameter(custParam))
+                if (custParam == null || cursor > param_end || !impinjTransitionSingleReporting.AddCustomParameter(custParam))
                 {
                     cursor = tmp_cursor_orig;
                     break;

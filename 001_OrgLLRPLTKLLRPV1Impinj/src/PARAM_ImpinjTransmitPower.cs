@@ -234,7 +234,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 ICustom_Parameter tempResult = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
                 // A nested parameter not allowed here is rewound and ends the loop, so the caller
                 // can decode it.
-                if(tempResult != null && cursor <= stopIndex && result.AddCustomParameter(tempResult) == false) 
+                if(tempResult == null || cursor > stopIndex || result.AddCustomParameter(tempResult) == false) 
                 {
                     cursor = innerCursor;
                     break;

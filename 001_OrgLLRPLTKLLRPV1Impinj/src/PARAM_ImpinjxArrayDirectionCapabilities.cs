@@ -304,7 +304,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 ICustom_Parameter tempResult = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
                 // If a nested parameter is not allowed here, the cursor rewinds to its start and
                 // decoding stops, leaving that parameter for the enclosing decoder.
-                if(tempResult != null && cursor <= stopIndex && result.AddCustomParameter(tempResult) == false) 
+                if(tempResult == null || cursor > stopIndex || result.AddCustomParameter(tempResult) == false) 
                 {
                     cursor = innerCursor;
                     break;

@@ -86,6 +86,13 @@ namespace CSharpTests
             Assert.True(System.Threading.Tasks.Task.Run(() => back = Decode(t, bits, ref cursor)).Wait(5000), "decoding never ends");
             Assert.Equal(bits.Length, cursor);
             Assert.Equal(p.ToString(), back.ToString());
+            // four zero bytes inside the declared length are no custom parameter: decoding stops before them
+            var padded = new BitArray(bits.Length + 32);
+            for (int i = 0; i < bits.Length; i++) padded[i] = bits[i];
+            for (int i = 0; i < 16; i++) padded[16 + i] = (padded.Length / 8 >> (15 - i) & 1) == 1;
+            cursor = 0;
+            Assert.True(System.Threading.Tasks.Task.Run(() => Decode(t, padded, ref cursor)).Wait(5000), "decoding never ends");
+            Assert.Equal(bits.Length, cursor);
             object fromXml = t.GetMethod("FromXmlNode", BindingFlags.Public | BindingFlags.Static | BindingFlags.DeclaredOnly).Invoke(null, new object[] { Xml(p.ToString()) });
             Assert.Equal(p.ToString(), fromXml.ToString());
             Assert.Equal(bits.Cast<bool>(), Encode((PARAM_Custom)fromXml).Cast<bool>());   // bit counts too
