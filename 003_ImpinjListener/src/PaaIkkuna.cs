@@ -204,13 +204,13 @@ namespace ImpinjListener
 
 		/// <summary>
 		/// Reads the hex text as decimal digits. '0'-'9' count as themselves, 'A'-'F' count as 0,
-		/// and characters below '0' are skipped, e.g. "12A4" gives 1204.
+		/// and characters below '0' are skipped, e.g. "12A4" gives 1204. A number past 2^32-1 gives 0.
 		/// </summary>
 		static uint tagin_numero( string lukuna )
 		{
 			int kohta;
 			uint numeroarvo;
-			uint epc_54 = 0;		// alustus varoen
+			ulong epc_54 = 0;		// alustus varoen
 
 			for (kohta = 0; kohta < lukuna.Length; kohta++)
 			{
@@ -231,7 +231,7 @@ namespace ImpinjListener
 				}
 			}
 
-			return epc_54;
+			return (uint) epc_54;
 		}
 
 		/// <summary>
@@ -341,12 +341,12 @@ namespace ImpinjListener
 			string lahetettava = EX_LISTA.SelectedItem.ToString();
 
 			// Rows from testaa start with "number; ". Message rows without ';' are ignored, and a
-			// non-numeric prefix makes int.Parse throw.
+			// non-numeric prefix makes uint.Parse throw.
 			int taulu_soppi = lahetettava.IndexOf(';',0);
 			if (taulu_soppi < 0)
 				return;
 
-			int lahetysnumero = int.Parse(lahetettava.Substring(0,taulu_soppi).Trim());
+			uint lahetysnumero = uint.Parse(lahetettava.Substring(0,taulu_soppi).Trim());
 
 			switch ( toiminta_tapa )
 			{
@@ -427,7 +427,7 @@ namespace ImpinjListener
 			if (taulu_soppi < 0)
 				return;
 
-			int poistettavanro = int.Parse(poistettava.Substring(0,taulu_soppi).Trim());
+			uint poistettavanro = uint.Parse(poistettava.Substring(0,taulu_soppi).Trim());
 
 			// Removing the tag lets its next read be forwarded at once; the click redraws the
 			// list.

@@ -187,24 +187,31 @@ namespace CSharpTests
                 Control<Button>(f, "button1").PerformClick();
                 Control<Button>(f, "tyhjaa").PerformClick();
                 ulong noon = (ulong)(new DateTime(2026, 12, 15, 12, 0, 0) - new DateTime(1970, 1, 1)).Ticks / 10;
-                foreach (ulong at in new[] { noon, noon + 4000000, noon + 6000000 })
+                Action<string, ulong> read = (epc, at) =>
                 {
                     var report = new Impinj.OctaneSdk.TagReport();
-                    report.Tags.Add(new Impinj.OctaneSdk.Tag { Epc = new Impinj.OctaneSdk.TagData("000000000000000000123456"), LastSeenTime = new Impinj.OctaneSdk.ImpinjTimestamp { Utc = at } });
+                    report.Tags.Add(new Impinj.OctaneSdk.Tag { Epc = new Impinj.OctaneSdk.TagData(epc), LastSeenTime = new Impinj.OctaneSdk.ImpinjTimestamp { Utc = at } });
                     PaaIkkuna.Luku_tapahtui(null, report);
-                }
+                };
+                foreach (ulong at in new[] { noon, noon + 4000000, noon + 6000000 })
+                    read("000000000000000000123456", at);
                 // BCD 123456 masked to 16 bits; the read 4 s later is a repeat, the one 2 s after that too
                 Assert.Equal("IMP-57920; 43200000", lines.ReadLine());
+                // unmasked, a number above the signed 32-bit range
+                Control<CheckBox>(f, "bitti_maski").Checked = false;
+                Control<Button>(f, "button1").PerformClick();
+                read("000000000000003000000001", noon + 8000000);
+                Assert.Equal("IMP-3000000001; 43208000", lines.ReadLine());
 
                 var list = Control<ListBox>(f, "EX_LISTA");
                 Control<Button>(f, "TESTAA").PerformClick();
                 Assert.Equal("57920; 2 aika:12:00:00,000 6 sek", list.Items[0]);
-                list.SelectedIndex = 0;
+                list.SelectedIndex = 1;
                 Control<Button>(f, "laheta_rivi").PerformClick();
-                Assert.StartsWith("IMP-57920; ", lines.ReadLine());
-                list.SelectedIndex = 0;
+                Assert.StartsWith("IMP-3000000001; ", lines.ReadLine());
+                list.SelectedIndex = 1;
                 Control<Button>(f, "poista_rivi").PerformClick();
-                Assert.Empty(list.Items);
+                Assert.Equal("57920; 2 aika:12:00:00,000 6 sek", Assert.Single(list.Items));
 
                 Control<Button>(f, "suljeyhteys").PerformClick();
                 Assert.Null(lines.ReadLine());
