@@ -42,6 +42,10 @@ Public Class TelnetConnection
         Return LeerHasta("$>#", TIMEOUT)
     End Function
 
+    Public Sub Close()
+        tcpSocket.Close()
+    End Sub
+
     Public ReadOnly Property IsConnected() As Boolean
         Get
             Return tcpSocket.Connected

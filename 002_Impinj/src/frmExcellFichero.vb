@@ -29,6 +29,7 @@ Public Class frmExcellFichero
             FileOpen(75, sNombre, OpenMode.Output)
             ' File number 75 must not be open elsewhere when this runs.
             FileClose(75)
+            Kill(sNombre)
             Me.DataGridView1.ClearSelection()
 
             'La columna 0 y 1 son titulos de participante
@@ -53,6 +54,7 @@ Public Class frmExcellFichero
             o_Excel.Quit()
             Descargar()
         Catch er As Exception
+            If o_Excel IsNot Nothing Then o_Excel.Quit()
             Descargar()
             MsgBox(er.Message, MsgBoxStyle.Critical)
         End Try

@@ -61,11 +61,13 @@ Partial Public Class frmPrincipal
 
             End If
 
-            ' The validation form is closed only on this path; the catch leaves it open.
             frmValidacion.Timer1.Enabled = False
             frmValidacion.Close()
 
         Catch ex As Exception
+            If tc IsNot Nothing Then tc.Close()
+            frmValidacion.Timer1.Enabled = False
+            frmValidacion.Close()
 
             MsgBox("Conexión no establecida con el lector", MsgBoxStyle.Critical)
             ComunicacionesToolStripMenuItem.Enabled = True
@@ -184,7 +186,7 @@ Partial Public Class frmPrincipal
             ' tags containing "0000" in their first four characters pass.
             tablaFiltros(0).valor = "0000"
             For i = 1 To 10
-                tablaFiltros(NumeroDeFiltros).valor = ""
+                tablaFiltros(i).valor = ""
             Next
 
             NumeroDeDorsales = 0

@@ -198,7 +198,7 @@ Partial Public Class frmPrincipal
     Public Sub Conectar()
         Try
 
-            Call ConectToServer(DireccionIP, "root", "PASSWORD_PLACEHOLDER", 23, 2000)
+            Call ConectToServer(DireccionIP, My.Settings.UsuarioLector, My.Settings.ClaveLector, 23, 2000)
 
         Catch ex As Exception
 
@@ -477,11 +477,11 @@ Partial Public Class frmPrincipal
                            "Jet OLEDB:Engine Type=5;")
             ' Cerramos la conexión
             CType(catADOX.ActiveConnection, ADODB.Connection).Close()
+            CrearBaseDatosADOX1 = True
 
             MessageBox.Show("Se ha creado con éxito la base de datos.", "Crear base de datos", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Crear base de datos", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            CrearBaseDatosADOX1 = True
         Finally
             catADOX.ActiveConnection = Nothing
             catADOX = Nothing
@@ -522,6 +522,7 @@ Partial Public Class frmPrincipal
 
             insertarParticipanteEnTablaADOX = True
         Catch ex As Exception
+            If CN.State <> 0 Then CN.Close()
             CN = Nothing
             MsgBox(ex.Message, MsgBoxStyle.Critical)
             Exit Function

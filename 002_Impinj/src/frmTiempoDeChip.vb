@@ -19,8 +19,9 @@ Public Class frmTiempoDeChip
         If ChipDeControl = "" Then
             MsgBox("Se necesita especificar un chip", MsgBoxStyle.Critical)
         Else
-            ' An all-zero time counts as not entered, so exactly midnight is rejected.
-            If TiempoDeTag = "00:00:00.000" Then
+            ' An all-zero time counts as not entered, so exactly midnight is rejected; so are minutes
+            ' or seconds above 59, and hours or milliseconds too wide for their field.
+            If TiempoDeTag = "00:00:00.000" Or Len(TiempoDeTag) <> 12 Or Val(minut) > 59 Or Val(segun) > 59 Then
                 MsgBox("Tiempo de chip no válido", MsgBoxStyle.Critical)
             Else
                 frmPrincipal.calculo_tiempo_chip()

@@ -36,6 +36,9 @@ namespace ADODB
             sqlite?.Close();
             sqlite = null;
         }
+
+        /// <summary>1 (adStateOpen) after Open, 0 (adStateClosed) after Close.</summary>
+        public int State => sqlite == null ? 0 : 1;
     }
 
     public class Parameter

@@ -51,6 +51,24 @@ Namespace My
                 Return CType(Me("DireccionIP"), String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("root")> _
+        Public ReadOnly Property UsuarioLector() As String
+            Get
+                Return CType(Me("UsuarioLector"), String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("PASSWORD_PLACEHOLDER")> _
+        Public ReadOnly Property ClaveLector() As String
+            Get
+                Return CType(Me("ClaveLector"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
