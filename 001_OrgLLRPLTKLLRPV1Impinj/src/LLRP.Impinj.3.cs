@@ -275,7 +275,8 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 // Custom Parameters
                 int duplicateCheckCursor = cursor;
                 ICustom_Parameter custom_param_tmp = CustomParamDecodeFactory.DecodeCustomParameter(ref bit_array, ref cursor, length);
-                if (custom_param_tmp == null || cursor > end_pos) { cursor = duplicateCheckCursor; break; } // no custom parameter here, or one that overruns: left for the caller
+                // No custom parameter here, or one that overruns end_pos: left for the caller.
+                if (custom_param_tmp == null || cursor > end_pos) { cursor = duplicateCheckCursor; break; }
                 else
                 {
                     // A refused extension is left undecoded: the cursor goes back to where it
