@@ -19,13 +19,12 @@ namespace ImpinjListener
 		/// </summary>
 		public PaaIkkuna()
 		{
-			System.EventArgs e = new System.EventArgs();
 			// The controls must exist before Etsi and the INI reads write to them.
 			InitializeComponent();
 
 			// Kun EXTime käynnissä, testaa yhteys ExTimeen ja käytä yhteyttä
 
-			Etsi(0, e);
+			Etsi(0, EventArgs.Empty);
 
 			// The file is looked up in the current working directory, so the settings depend on
 			// where the program is started.
@@ -33,35 +32,34 @@ namespace ImpinjListener
 
 			// Values longer than 260 characters are cut. Missing keys fall back to the default
 			// given in each call.
-			System.Text.StringBuilder muistinsijoitus = new System.Text.StringBuilder(260);
-			GetPrivateProfileString("Impinj", "IP", "192.168.1.100", muistinsijoitus, (uint) muistinsijoitus.Capacity, tiedosto_hakemitoon);
-			ip_osoite.Text = muistinsijoitus + "";
+			System.Text.StringBuilder puskuri = new System.Text.StringBuilder(260);
+			GetPrivateProfileString("Impinj", "IP", "192.168.1.100", puskuri, (uint) puskuri.Capacity, tiedosto_hakemitoon);
+			ip_osoite.Text = puskuri.ToString();
 
-			GetPrivateProfileString("Impinj", "listankoko", "32", muistinsijoitus, (uint) muistinsijoitus.Capacity, tiedosto_hakemitoon);
-			LISTANKOKO.Text = muistinsijoitus + "";
+			GetPrivateProfileString("Impinj", "listankoko", "32", puskuri, (uint) puskuri.Capacity, tiedosto_hakemitoon);
+			LISTANKOKO.Text = puskuri.ToString();
 
 			// A non-numeric value in the INI makes int.Parse throw here, and the form is not
 			// created.
 			kl.alusta(int.Parse(LISTANKOKO.Text));
 
-			GetPrivateProfileString("Impinj", "aikaraja", "5", muistinsijoitus, (uint) muistinsijoitus.Capacity, tiedosto_hakemitoon);
-			AIKARAJA.Text = muistinsijoitus + "";
+			GetPrivateProfileString("Impinj", "aikaraja", "5", puskuri, (uint) puskuri.Capacity, tiedosto_hakemitoon);
+			AIKARAJA.Text = puskuri.ToString();
 			aikaraja = ulong.Parse(AIKARAJA.Text) ;
 
-			GetPrivateProfileString("Impinj", "aikakanavat", "IIII", muistinsijoitus, (uint) muistinsijoitus.Capacity, tiedosto_hakemitoon);
-			aikakanavat.Text = muistinsijoitus + "";
-			String kanavakoodit = muistinsijoitus.ToString();
+			GetPrivateProfileString("Impinj", "aikakanavat", "IIII", puskuri, (uint) puskuri.Capacity, tiedosto_hakemitoon);
+			aikakanavat.Text = puskuri.ToString();
 			// Fewer than four channel characters throws at startup.
 			kanava1 = (byte) aikakanavat.Text[0];
 			kanava2 = (byte) aikakanavat.Text[1];
 			kanava3 = (byte) aikakanavat.Text[2];
 			kanava4 = (byte) aikakanavat.Text[3];
 
-			GetPrivateProfileString("Impinj", "maskaus", "1", muistinsijoitus, (uint) muistinsijoitus.Capacity, tiedosto_hakemitoon);
+			GetPrivateProfileString("Impinj", "maskaus", "1", puskuri, (uint) puskuri.Capacity, tiedosto_hakemitoon);
 
 			// Sirunumerosta voidaan käyttää vain 16 alinta bittiä
 
-			if (int.Parse(muistinsijoitus.ToString()) == 0)		
+			if (int.Parse(puskuri.ToString()) == 0)		
 				bitti_maski.Checked = false;
 			else
 				bitti_maski.Checked = true;
@@ -69,11 +67,11 @@ namespace ImpinjListener
 			maskaa_numero = bitti_maski.Checked;				// tagille numerorajaus 65535
 
 
-			GetPrivateProfileString("Impinj", "tulkinta", "0", muistinsijoitus, (uint) muistinsijoitus.Capacity, tiedosto_hakemitoon);
+			GetPrivateProfileString("Impinj", "tulkinta", "0", puskuri, (uint) puskuri.Capacity, tiedosto_hakemitoon);
 
 			// Sirunumero tulkitaan heksadesimaalilukuna (0) tai BCD-numerona (1)
 
-			if (int.Parse(muistinsijoitus.ToString()) == 0)		
+			if (int.Parse(puskuri.ToString()) == 0)		
 				koodaus_tapa.Checked = false;
 			else
 				koodaus_tapa.Checked = true;
@@ -81,9 +79,9 @@ namespace ImpinjListener
 			koodaus_muoto = koodaus_tapa.Checked;				// sirunumero BCD-numerona
 
 
-			GetPrivateProfileString("Impinj", "rutiini", "0", muistinsijoitus, (uint) muistinsijoitus.Capacity, tiedosto_hakemitoon);
+			GetPrivateProfileString("Impinj", "rutiini", "0", puskuri, (uint) puskuri.Capacity, tiedosto_hakemitoon);
 
-			toiminta_tapa = int.Parse(muistinsijoitus.ToString());
+			toiminta_tapa = int.Parse(puskuri.ToString());
 			// Checking a radio button raises CheckedChanged, which runs the matching Vaihtoehdot
 			// handler.
 			switch(toiminta_tapa)
@@ -127,13 +125,13 @@ namespace ImpinjListener
 
 				if(ExTime_ohjelma == null)
 				{
-					Process[] keltainenikkuna = Process.GetProcessesByName("ExTime");
+					Process[] ExTimet = Process.GetProcessesByName("ExTime");
 
 					// Connects only when exactly one ExTime process runs. With several running,
 					// none is chosen.
-					if(keltainenikkuna.Count() == 1)
+					if(ExTimet.Count() == 1)
 					{
-						ExTime_ohjelma = keltainenikkuna[0];
+						ExTime_ohjelma = ExTimet[0];
 
 						kelloaika_ExTimelle();
 
@@ -141,7 +139,7 @@ namespace ImpinjListener
 					}
 					else
 					{
-						if(keltainenikkuna.Count() > 1)
+						if(ExTimet.Count() > 1)
 						{
 							MessageBox.Show("ExTime käynnistetty monta kertaa", "ExTime ongelmia");
 						}
@@ -167,11 +165,11 @@ namespace ImpinjListener
 
 				if(ExTime_ohjelma == null)
 				{
-					Process[] races = Process.GetProcessesByName("ExTime");
+					Process[] ExTimet = Process.GetProcessesByName("ExTime");
 
-					if(races.Count() == 1)
+					if(ExTimet.Count() == 1)
 					{
-						ExTime_ohjelma = races[0];
+						ExTime_ohjelma = ExTimet[0];
 
 						kelloaika_ExTimelle();
 
@@ -179,7 +177,7 @@ namespace ImpinjListener
 					}
 					else
 					{
-						if(races.Count() > 1)
+						if(ExTimet.Count() > 1)
 						{
 							MessageBox.Show("ExTime käynnistetty monta kertaa", "ExTime ongelmia");
 						}
@@ -215,17 +213,17 @@ namespace ImpinjListener
 		/// </summary>
 		public void Etsi( object sender, EventArgs e)
 		{
-			int siltaprosessi;
+			int ExTime_maara;
 
 			// Matches the process name without extension. It is called from the constructor before
 			// the window is shown, so its message boxes appear first.
-			Process[] sillat = Process.GetProcessesByName("ExTime");
+			Process[] ExTimet = Process.GetProcessesByName("ExTime");
 
-			siltaprosessi=sillat.Count();
+			ExTime_maara=ExTimet.Count();
 
-			if(siltaprosessi == 1)
+			if(ExTime_maara == 1)
 			{
-				ExTime_ohjelma = sillat[0];
+				ExTime_ohjelma = ExTimet[0];
 
 				kelloaika_ExTimelle();
 
@@ -233,7 +231,7 @@ namespace ImpinjListener
 				return;
 			}
 
-			if(siltaprosessi > 1)
+			if(ExTime_maara > 1)
 			{
 				MessageBox.Show("ExTime on käynnistetty monta kertaa", "ExTime ongelmia");
 				return;
@@ -241,7 +239,7 @@ namespace ImpinjListener
 
 			// muutoin 0 ExTimeä
 
-			if(siltaprosessi < 1)
+			if(ExTime_maara < 1)
 			{
 				MessageBox.Show("ExTimeä ei ole käynnistetty tällä koneella", "ExTime ongelmia");
 			}
@@ -257,10 +255,10 @@ namespace ImpinjListener
 			byte tietueen_koodi = 73;
 			int kelloaika;				// millisekunteina keskiyöstä
 
-			System.DateTime noin = System.DateTime.Now;
-			System.DateTime iltapaiva = System.DateTime.Today;
+			System.DateTime nyt = System.DateTime.Now;
+			System.DateTime keskiyo = System.DateTime.Today;
 
-			kelloaika = (int)((noin.ToBinary() - iltapaiva.ToBinary()) / 10000 );
+			kelloaika = (int)((nyt.ToBinary() - keskiyo.ToBinary()) / 10000 );
 
 			PostMessage( ExTime_ohjelma.MainWindowHandle,
 					   32893,
@@ -297,21 +295,21 @@ namespace ImpinjListener
 		/// </summary>
 		public void testaa( object sender, EventArgs e)
 		{
-			int siirtopaikka;
-			int kntun, mtun, stun, msttun;
+			int paikkoja;
+			int tunnit, minuutit, sekunnit, millisekunnit;
 
 			uint nro;
 			uint kpl;
 			ulong stamp;				// aika
 			ulong kesto;				
 
-			siirtopaikka = kl.loppupaikka;
+			paikkoja = kl.loppupaikka;
 			// Applies the time limit box value, which onko_tama uses for following reads.
 			aikaraja = ulong.Parse(AIKARAJA.Text);
 
 			EX_LISTA.Items.Clear();
 
-			for(int i=0; i<siirtopaikka; i++)
+			for(int i=0; i<paikkoja; i++)
 			{
 				nro = kl.anna_numero(i);
 
@@ -323,22 +321,22 @@ namespace ImpinjListener
 
 					// ajan lasku millisekunteina
 
-					msttun = (int) stamp % 1000;
+					millisekunnit = (int) stamp % 1000;
 					// e.g. stamp 45,296,789 ms gives 12:34:56,789.
-					ulong mmm = (stamp / 1000);
+					ulong sekunteina = stamp / 1000;
 
-					kntun = (int) mmm / (60 * 60);
-					mtun = (int) mmm / 60;
-					mtun = mtun - (60*kntun);
-					stun = (int) mmm % 60;
+					tunnit = (int) sekunteina / (60 * 60);
+					minuutit = (int) sekunteina / 60;
+					minuutit = minuutit - (60*tunnit);
+					sekunnit = (int) sekunteina % 60;
 				
 					kesto = kl.anna_kesto(i);		// sekunteina
 
-					string ekaosa = string.Format("{0:d2}:{1:d2}:{2:d2},{3:d3} {4} sek", kntun, mtun, stun, msttun, kesto);
+					string aikateksti = string.Format("{0:d2}:{1:d2}:{2:d2},{3:d3} {4} sek", tunnit, minuutit, sekunnit, millisekunnit, kesto);
 					
 					// send_line and poista_tama_tagi read the number before "; ", so this format
 					// must stay.
-					EX_LISTA.Items.Add(nro.ToString() + "; " + kpl.ToString() + " aika:" + ekaosa);
+					EX_LISTA.Items.Add(nro.ToString() + "; " + kpl.ToString() + " aika:" + aikateksti);
 				}
 			}
 		}
@@ -351,14 +349,14 @@ namespace ImpinjListener
 			string hostName = Dns.GetHostName();
 			IPAddress[] taman_ipPC = Dns.GetHostAddresses(hostName);
 
-			foreach (IPAddress ip_nipo in taman_ipPC)
+			foreach (IPAddress osoite in taman_ipPC)
 			{
 				// IPv6 addresses go to the list, and tamaPC ends with the last other address.
-				if (ip_nipo.AddressFamily.ToString() == ProtocolFamily.InterNetworkV6.ToString())
-					EX_LISTA.Items.Add(ip_nipo.ToString());
+				if (osoite.AddressFamily == AddressFamily.InterNetworkV6)
+					EX_LISTA.Items.Add(osoite.ToString());
 
 				else
-					tamaPC.Text = ip_nipo.ToString();
+					tamaPC.Text = osoite.ToString();
 			}
 		}
 

@@ -13,21 +13,21 @@ namespace ImpinjListener
 		/// </summary>
 		public void Impj_dataluku( object sender, EventArgs e)
 		{
-			string mia_laite;
-			var oikearalaiskoskya = MessageBoxButtons.YesNo;
+			string otsikko;
+			var painikkeet = MessageBoxButtons.YesNo;
 
-			mia_laite = string.Format("Lukija osoitteessa {0}", ip_osoite.Text);
+			otsikko = string.Format("Lukija osoitteessa {0}", ip_osoite.Text);
 
 			// The address is taken from the text box on every start and is stored even when the
 			// start is declined.
 			Program.READER_HOSTNAME = ip_osoite.Text;		// read address from main window
-			if (MessageBox.Show("Aloitetaan lukijan käyttö ",mia_laite , oikearalaiskoskya) == DialogResult.Yes)
+			if (MessageBox.Show("Aloitetaan lukijan käyttö ",otsikko , painikkeet) == DialogResult.Yes)
 			{
 				EX_LISTA.Items.Add("Käynnistetään lukija" + Program.READER_HOSTNAME);
 				Program.Lukijan_ohjelma();
 			}
             else
-                MessageBox.Show("Lukijaa ei käynnistetty ", mia_laite);
+                MessageBox.Show("Lukijaa ei käynnistetty ", otsikko);
         }
 
 		/// <summary>
@@ -35,17 +35,17 @@ namespace ImpinjListener
 		/// </summary>
 		public void Impj_dataluku_lopetus( object sender, EventArgs e)
 		{
-			var oikearalaiskoskya = MessageBoxButtons.YesNo;
+			var painikkeet = MessageBoxButtons.YesNo;
 
-			string mia_laite = string.Format("Lukija osoitteessa {0}", ip_osoite.Text);
+			string otsikko = string.Format("Lukija osoitteessa {0}", ip_osoite.Text);
 
-			if (MessageBox.Show("Lopetaanko lukijan käyttö ",mia_laite , oikearalaiskoskya) == DialogResult.Yes)
+			if (MessageBox.Show("Lopetaanko lukijan käyttö ",otsikko , painikkeet) == DialogResult.Yes)
 			{
 				// The reader is stopped only on Yes.
 				Program.Lukijan_lopetus();
 			}
             else 
-				MessageBox.Show("Homma jatkuu ",mia_laite );
+				MessageBox.Show("Homma jatkuu ",otsikko );
         }
 	}
 }

@@ -31,7 +31,7 @@ namespace ImpinjListener
 		static private byte kanava3;		// kanavakoodit
 		static private byte kanava4;		// kanavakoodit
 
-		static private uint ISOLUKU = 4294967295;	// 2^32-1
+		static private uint ISOLUKU = uint.MaxValue;	// 2^32-1
 
 		static private bool maskaa_numero;			// nollaa biteistä 16 ylintä
 		static private bool koodaus_muoto;			// Sirujen numero käsitellään BCD:nä
@@ -84,9 +84,6 @@ namespace ImpinjListener
 		/// </summary>
 		public static void Luku_tapahtui( ImpinjReader sender, TagReport report )
 		{
-			Encoding T_koodisto = Encoding.UTF8;
-			Encoding A_koodisto = Encoding.ASCII;
-
 			// One day in microseconds: 24 × 3600 × 1,000,000 = 86,400,000,000.
 			ulong modulo = 24UL * 3600 * 1000000;			// vuorokausi mikrosekunteina
 
@@ -117,7 +114,7 @@ namespace ImpinjListener
 					// Utc counts microseconds from the Unix epoch, which began at midnight UTC, so
 					// the remainder is time since UTC midnight. After /1000 the value is at most
 					// 86,399,999 ms, which fits the 32-bit message parameter.
-					taginaika = taginaika % (modulo);						// jäljelle jää aika (mikrosekunteina) joka seuraa 00:00:00.0000 hetkestä
+					taginaika = taginaika % modulo;						// jäljelle jää aika (mikrosekunteina) joka seuraa 00:00:00.0000 hetkestä
 					taginaika = taginaika / 1000;							// millisekunteina keskiyöstä
 		
 					// The dedup uses the number after masking, so tags with the same low 16 bits
@@ -162,8 +159,8 @@ namespace ImpinjListener
 							// what the receiving window reads.
 							PostMessage( ExTime_ohjelma.MainWindowHandle,	// tarvitaan ExTime-ohjelma
 										 32894,							// vain taginumero
-										 (uint) (kanavan_koodi),			// aikakanavan koodi
-										 (uint) (ulos));					// tagin numero
+										 kanavan_koodi,			// aikakanavan koodi
+										 ulos);					// tagin numero
 
 						}
 
@@ -175,8 +172,8 @@ namespace ImpinjListener
 
 							PostMessage( ExTime_ohjelma.MainWindowHandle,	// ExTime ohjelma			
 										 32895,							// taginumero ja aika
-										 (uint) (taginaika),			// WPARAM = aika millisekunteina keskiyöstä
-										 (uint) (ulos));					// LPARAM = tagin numero
+										 (uint) taginaika,			// WPARAM = aika millisekunteina keskiyöstä
+										 ulos);					// LPARAM = tagin numero
 						}
 
 						if(toiminta_tapa == 3)
@@ -188,8 +185,8 @@ namespace ImpinjListener
 
 							string lahete_sanoma = string.Format("IMP-{0}; {1}\n", ulos, taginaika);
 
-							Byte[] lahete_paketti = T_koodisto.GetBytes(lahete_sanoma);
-							kanavan_numero = Ex_client.Send(lahete_paketti, 0, lahete_paketti.Length, 0);	// SocketFlags.None
+							Byte[] lahete_paketti = Encoding.UTF8.GetBytes(lahete_sanoma);
+							Ex_client.Send(lahete_paketti, 0, lahete_paketti.Length, SocketFlags.None);
 						}
 					}
 				}
@@ -210,7 +207,7 @@ namespace ImpinjListener
 		{
 			int kohta;
 			uint numeroarvo;
-			ulong epc_54 = 0;		// alustus varoen
+			ulong luku = 0;		// alustus varoen
 
 			for (kohta = 0; kohta < lukuna.Length; kohta++)
 			{
@@ -222,16 +219,16 @@ namespace ImpinjListener
 					if(numeroarvo > 9)		// aakkoset nollaksi
 						numeroarvo=0;
 
-					epc_54 *= 10;
+					luku *= 10;
 
-					epc_54 = epc_54 + numeroarvo;
+					luku = luku + numeroarvo;
 
-					if(epc_54 > ISOLUKU)
+					if(luku > ISOLUKU)
 						return 0;
 				}
 			}
 
-			return (uint) epc_54;
+			return (uint) luku;
 		}
 
 		/// <summary>
@@ -242,7 +239,7 @@ namespace ImpinjListener
 		{
 			int kohta;
 			uint numeroarvo;
-			uint epc_54 = 0;		// alustus varoen
+			uint luku = 0;		// alustus varoen
 
 			for (kohta = 0; kohta < lukuna.Length; kohta++)
 			{
@@ -254,16 +251,16 @@ namespace ImpinjListener
 					if(numeroarvo > 9)		// A-F -> 10-15
 						numeroarvo=numeroarvo-7;
 
-					epc_54 *= 16;
+					luku *= 16;
 
-					epc_54 = epc_54 + numeroarvo;
+					luku = luku + numeroarvo;
 
-					if(epc_54 > ISOLUKU)
+					if(luku > ISOLUKU)
 						return 0;
 				}
 			}
 
-			return epc_54;
+			return luku;
 		}
 
         // Odotetaan, että ExTime ottaa yhteyden lukijalaitteeseen
@@ -342,11 +339,11 @@ namespace ImpinjListener
 
 			// Rows from testaa start with "number; ". Message rows without ';' are ignored, and a
 			// non-numeric prefix makes uint.Parse throw.
-			int taulu_soppi = lahetettava.IndexOf(';',0);
-			if (taulu_soppi < 0)
+			int puolipiste = lahetettava.IndexOf(';',0);
+			if (puolipiste < 0)
 				return;
 
-			uint lahetysnumero = uint.Parse(lahetettava.Substring(0,taulu_soppi).Trim());
+			uint lahetysnumero = uint.Parse(lahetettava.Substring(0,puolipiste).Trim());
 
 			switch ( toiminta_tapa )
 			{
@@ -354,10 +351,10 @@ namespace ImpinjListener
 				case 1:					// vain numero
 					if (ExTime_ohjelma != null)
 					{
-						PostMessage((IntPtr) ExTime_ohjelma.MainWindowHandle,
-							(uint) 32894,
-							(uint) 0,
-							(uint) lahetysnumero
+						PostMessage(ExTime_ohjelma.MainWindowHandle,
+							32894,
+							0,
+							lahetysnumero
 									);
 					}
 					else
@@ -370,10 +367,10 @@ namespace ImpinjListener
 				case 2:					// vain numero
 					if (ExTime_ohjelma != null)
 					{
-						PostMessage((IntPtr) ExTime_ohjelma.MainWindowHandle,
-							(uint) 32894,
-							(uint) 0,
-							(uint) lahetysnumero
+						PostMessage(ExTime_ohjelma.MainWindowHandle,
+							32894,
+							0,
+							lahetysnumero
 									);
 					}
 					else
@@ -391,15 +388,12 @@ namespace ImpinjListener
 						return;
 					}
 
-					Encoding T_koodisto = Encoding.UTF8;
-					Encoding A_koodisto = Encoding.ASCII;
-
-					System.DateTime noin = System.DateTime.Now;
-					System.DateTime iltapaiva = System.DateTime.Today;
+					System.DateTime nyt = System.DateTime.Now;
+					System.DateTime keskiyo = System.DateTime.Today;
 
 					long kelloaika;
-					kelloaika = noin.ToBinary();
-					kelloaika -= iltapaiva.ToBinary();
+					kelloaika = nyt.ToBinary();
+					kelloaika -= keskiyo.ToBinary();
 					// Ticks are 100 ns, so /10000 gives milliseconds, e.g. 8 h = 288,000,000,000
 					// ticks = 28,800,000 ms. This uses the local clock, while reads use UTC-based
 					// reader time.
@@ -408,8 +402,8 @@ namespace ImpinjListener
 					// "IMP-3198036343; 86400000\n"
 					string lahete_sanoma = string.Format("IMP-{0}; {1}\n", lahetysnumero, kelloaika);
 
-					Byte[] lahete_paketti = T_koodisto.GetBytes(lahete_sanoma);
-					Ex_client.Send(lahete_paketti, 0, lahete_paketti.Length, 0);	// SocketFlags.None
+					Byte[] lahete_paketti = Encoding.UTF8.GetBytes(lahete_sanoma);
+					Ex_client.Send(lahete_paketti, 0, lahete_paketti.Length, SocketFlags.None);
 
 					break;
 
@@ -423,25 +417,21 @@ namespace ImpinjListener
 
 			string poistettava = EX_LISTA.SelectedItem.ToString();
 
-			int taulu_soppi = poistettava.IndexOf(';',0);
-			if (taulu_soppi < 0)
+			int puolipiste = poistettava.IndexOf(';',0);
+			if (puolipiste < 0)
 				return;
 
-			uint poistettavanro = uint.Parse(poistettava.Substring(0,taulu_soppi).Trim());
+			uint poistettavanro = uint.Parse(poistettava.Substring(0,puolipiste).Trim());
 
 			// Removing the tag lets its next read be forwarded at once; the click redraws the
 			// list.
-			kl.poista_tama((uint) poistettavanro);
+			kl.poista_tama(poistettavanro);
 
 			TESTAA.PerformClick();
 		}
 
 		public void ota_kayttoon( object sender, EventArgs e)
 		{
-			string kanavakoodit;
-
-			kanavakoodit = aikakanavat.Text;
-
 			// Needs at least four characters, or the indexing throws. Only the low byte of each
 			// character is kept, and a fifth character is ignored.
 			kanava1 = (byte) aikakanavat.Text[0];
@@ -449,8 +439,8 @@ namespace ImpinjListener
 			kanava3 = (byte) aikakanavat.Text[2];
 			kanava4 = (byte) aikakanavat.Text[3];
 
-			maskaa_numero = (bool) bitti_maski.Checked;
-			koodaus_muoto = (bool) koodaus_tapa.Checked;
+			maskaa_numero = bitti_maski.Checked;
+			koodaus_muoto = koodaus_tapa.Checked;
 
 			button1.Enabled=false;
 		}
