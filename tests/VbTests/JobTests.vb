@@ -26,7 +26,7 @@ Public Class JobTests
             File.WriteAllText("RESULTADOS.txt", "old results")
             File.WriteAllText("INSERTADOS.txt", "x")
 
-            ' T2: antennas 1 and 3 and the test tag accepted; no antenna is refused
+            ' Antennas 1 and 3 and the test tag accepted; no antenna is refused
             Assert.Equal({"NO SE HA SELECCIONADO NINGUNA ANTENA"}, Responder(DialogResult.OK, Sub() f.btnAceptar.PerformClick()))
             f.chkAntena1.Checked = True
             f.chkAntena3.Checked = True
@@ -35,7 +35,7 @@ Public Class JobTests
             Assert.True(lector.Visto("ADD_ROSPEC 2 1 Disabled 2000 1,3"))
             Assert.True(lector.Visto("ENABLE_ROSPEC 3 1"))
 
-            ' T3: the old results are copied aside, each tick starts the ROSpec, reads become lines
+            ' The old results are copied aside, each tick starts the ROSpec, reads become lines
             HoraInicio = Format(DateTime.UtcNow.AddMinutes(-1), "HH:mm:ss")   ' the reader stand-in's clock, not synchronised here
             f.btnInicio.PerformClick()
             Assert.Single(Directory.GetFiles(".", "RESULTADOS_*.txt"))
@@ -48,7 +48,7 @@ Public Class JobTests
             Assert.True(lector.Visto(Epc("000202") & " antenna 2 not read"))
             Assert.True(Esperar(Function() File.Exists("RESULT_BACKUP.txt") AndAlso File.ReadAllLines("RESULT_BACKUP.txt").Length = 2))
 
-            ' T5: the results file is written and the insert/delete backups go
+            ' The results file is written and the insert/delete backups go
             Assert.Equal({"DESEAS FINALIZAR LA CAPTACIÓN DE DATOS?"}, Responder(DialogResult.OK, Sub() f.btnFin.PerformClick()))
             Dim resultados As String() = File.ReadAllLines("RESULTADOS.txt")
             Assert.Equal(2, resultados.Length)
@@ -65,7 +65,7 @@ Public Class JobTests
             f.chkAntena2.Checked = True
             f.btnAceptar.PerformClick()
 
-            ' T4: pause disables the ROSpec, resume enables it again
+            ' Pause disables the ROSpec, resume enables it again
             f.btnPausa.PerformClick()
             Assert.True(lector.Visto("DISABLE_ROSPEC 4 1"))
             Assert.Equal(Color.Orange, f.lstLista.BackColor)
@@ -74,7 +74,7 @@ Public Class JobTests
             Assert.True(lector.Visto("ENABLE_ROSPEC 5 1"))
             Assert.Equal(Color.GreenYellow, f.lstLista.BackColor)
 
-            ' T19: with the power on, a chosen power rebuilds the ROSpec with its transmitter
+            ' With the power on, a chosen power rebuilds the ROSpec with its transmitter
             f.ComboBox3.SelectedItem = "NO"
             f.ComboBox3.SelectedItem = "SI"
             f.cmbPotencia.SelectedItem = "30"
@@ -91,7 +91,7 @@ Public Class JobTests
         HoraActual = TimeString
         HoraInicio = f.restaTiemposSinMs(HoraActual, "00:01:00")
 
-        ' T6: a bib with no time takes the clock; typed times are the race time
+        ' A bib with no time takes the clock; typed times are the race time
         f.txtCorredor.Text = "42"
         f.cmdInsertar.PerformClick()
         f.txtCorredor.Text = "7"
@@ -109,7 +109,7 @@ Public Class JobTests
         Assert.Equal({"Dato no válido"}, Responder(DialogResult.OK, Sub() f.cmdInsertar.PerformClick()))
         Assert.Equal(2, NumeroDeParticipantesTE)
 
-        ' T7: the runner goes, into ELIMINADOS.txt; the entry moved into its place keeps its lap
+        ' The runner goes, into ELIMINADOS.txt; the entry moved into its place keeps its lap
         Corredor("000007", "01:20:00.000", "00", 2)
         f.txtCorredor.Text = "42"
         f.cmdEliminar.PerformClick()
@@ -126,7 +126,7 @@ Public Class JobTests
         HoraInicio = "09:59:00"
         Corredor("000042", "00:10:00.000")
 
-        ' T8: a start one minute later takes a minute from every runner
+        ' A start one minute later takes a minute from every runner
         f.HoraDeInicioToolStripMenuItem.PerformClick()
         Dim hora As frmHoraInicio = Global.Impinj.My.MyProject.Forms.frmHoraInicio
         hora.txtHora.Text = "10:00:00"
@@ -163,7 +163,7 @@ Public Class JobTests
         Dim f As frmPrincipal = Principal()
         HoraInicio = "10:00:00"
 
-        ' T9: several laps, 5 s apart at least
+        ' Several laps, 5 s apart at least
         f.cmbVueltas.SelectedItem = "VARIAS"
         f.cmbIntervaloVuelta.SelectedItem = "00:00:05"
         Assert.False(FlagUnicaVuelta)
@@ -174,7 +174,7 @@ Public Class JobTests
         Assert.Equal(2, NumeroDeParticipantesTE)
         Assert.Equal({1, 2}, ParticipanteTE.Take(2).Select(Function(p) p.vuelta).ToArray())
 
-        ' T10: sorted by time and drawn with the lap; the list is cleared
+        ' Sorted by time and drawn with the lap; the list is cleared
         Corredor("000202", "00:00:10.000", "02")
         f.ToolStripMenuItem10.PerformClick()
         Assert.Equal({"00:00:10.000", "00:00:30.000", "00:00:40.000"}, ParticipanteTE.Take(3).Select(Function(p) p.tiempo).ToArray())
@@ -192,13 +192,13 @@ Public Class JobTests
         Corredor("000202", "00:20:00.000", "02")
         Corredor("000101", "00:10:00.000", "01")
 
-        ' T11: sorted, one line a runner
+        ' Sorted, one line a runner
         File.WriteAllText("RESULTADOS.txt", "")
         f.FicheroDeResultadosToolStripMenuItem.PerformClick()
         Assert.Equal({"000001" & vbTab & "21" & vbTab & "0000000000000101" & vbTab & "01" & vbTab & "00:10:00.000",
                       "000002" & vbTab & "21" & vbTab & "0000000000000202" & vbTab & "02" & vbTab & "00:20:00.000"}, File.ReadAllLines("RESULTADOS.txt"))
 
-        ' T16: the backup file the timer wrote makes the table again
+        ' The backup file the timer wrote makes the table again
         File.Copy("RESULTADOS.txt", "RESULT_BACKUP.txt")
         NumeroDeParticipantesTE = 0
         f.ToolStripMenuItem5.PerformClick()
@@ -211,7 +211,7 @@ Public Class JobTests
         f.genero_tabla_entrada(Epc("000101"), "10:30:00.000", 1)
         Assert.Equal(2, NumeroDeParticipantesTE)
 
-        ' T23: exit writes the results and closes the window
+        ' Exit writes the results and closes the window
         File.Delete("RESULTADOS.txt")
         Assert.Equal({"DESEAS SALIR DEL PROGRAMA?"}, Responder(DialogResult.OK, Sub() f.SalirToolStripMenuItem.PerformClick()))
         Assert.Equal(2, File.ReadAllLines("RESULTADOS.txt").Length)
@@ -224,7 +224,7 @@ Public Class JobTests
         Corredor("000101", "00:10:00.000", "01")
         Corredor("000202", "00:20:00.000", "02")
 
-        ' T12: the grid to Resultados.xls
+        ' The grid to Resultados.xls
         f.ToolStripMenuItem2.PerformClick()
         Dim excel As frmExcellFichero = Global.Impinj.My.MyProject.Forms.frmExcellFichero
         excel.ExportarDatosAExcellToolStripMenuItem.PerformClick()
@@ -234,7 +234,7 @@ Public Class JobTests
             Assert.Equal({"0002", "000202", "02", "00:20:00.000"}, Enumerable.Range(0, 4).Select(Function(c) hoja.GetRow(1).GetCell(c).StringCellValue).ToArray())
         End Using
 
-        ' T13: the table to lecturasRFID.mdb, table lecturas
+        ' The table to lecturasRFID.mdb, table lecturas
         Directory.CreateDirectory("C:/Archivos de programa/Lordevo/ProcesaLecturasRFID")
         Dim mensajes As List(Of String) = Responder(DialogResult.OK, Sub() f.ToolStripMenuItem4.PerformClick())
         Assert.Equal({"Base de datos creada con éxito"}, mensajes)
@@ -255,7 +255,7 @@ Public Class JobTests
         Dim f As frmPrincipal = Principal()
         HoraInicio = "10:00:00"
 
-        ' T14: chip to bib from Dorsales.xlsx, sheet Hoja1
+        ' Chip to bib from Dorsales.xlsx, sheet Hoja1
         Using libro As New NPOI.XSSF.UserModel.XSSFWorkbook()
             Dim hoja = libro.CreateSheet(HOJA_EXCEL)
             hoja.CreateRow(0).CreateCell(0).SetCellValue("000101")
@@ -283,7 +283,7 @@ Public Class JobTests
         Assert.Equal("000007", ParticipanteTE(0).tag)
         Assert.Equal("000009", ParticipanteTE(1).tag)
 
-        ' T15: another filter lets its tags in
+        ' Another filter lets its tags in
         f.FiltrosToolStripMenuItem.PerformClick()
         Dim filtro As frmFiltro = Global.Impinj.My.MyProject.Forms.frmFiltro
         Assert.Equal("0000", filtro.txtFiltros.Text.Trim())
@@ -302,7 +302,7 @@ Public Class JobTests
         tc.Login(USER, "secreto", 2000)
         GetType(frmPrincipal).GetField("tc", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, tc)
 
-        ' T17: what ConectToServer sends once the reader check has passed
+        ' What ConectToServer sends once the reader check has passed
         Dim hora As String = TimeString
         f.EnviarDatos()
         Dim despues As String = TimeString
@@ -314,7 +314,7 @@ Public Class JobTests
     Public Sub ModesSetTheDensityAndTheScreen()
         Dim f As frmPrincipal = Principal()
 
-        ' T18: the reading modes, from the menu and the combo
+        ' The reading modes, from the menu and the combo
         f.METAToolStripMenuItem1.PerformClick()
         Assert.Equal(META, SeleccionDensidad)
         Assert.Equal("META", f.ComboBox1.Text)
@@ -351,7 +351,7 @@ Public Class JobTests
         Corredor("000202", "00:11:00.000", "03", 1)
         Corredor("000101", "00:20:00.000", "03", 2)
 
-        ' T20: one file an antenna, one file a lap
+        ' One file an antenna, one file a lap
         Responder(DialogResult.OK, Sub() f.ToolStripMenuItem11.PerformClick(), Sub(d) d.Close())
         Assert.Equal({"000001" & vbTab & "21" & vbTab & "0000000000000202" & vbTab & "03" & vbTab & "00:11:00.000",
                       "000002" & vbTab & "21" & vbTab & "0000000000000101" & vbTab & "03" & vbTab & "00:20:00.000"}, File.ReadAllLines("ANTENA_03.txt"))
@@ -360,7 +360,7 @@ Public Class JobTests
         Assert.Equal(2, File.ReadAllLines("VUELTA_01.txt").Length)
         Assert.StartsWith("000001" & vbTab & "21" & vbTab & "0000000000000101" & vbTab & "03", File.ReadAllText("VUELTA_02.txt"))
 
-        ' T21: a selected line's runner
+        ' A selected line's runner
         f.redibujo_datos()
         f.lstLista.SelectedIndex = 1
         Dim datos As frmDatosParticipante = Global.Impinj.My.MyProject.Forms.frmDatosParticipante
@@ -369,7 +369,7 @@ Public Class JobTests
         f.lstLista.SelectedIndex = 0   ' with the window open
         Assert.Equal("Dorsal: 000101", datos.lblTag.Text)
 
-        ' T22: about
+        ' About
         f.AcercaDeToolStripMenuItem.PerformClick()
         Assert.True(Global.Impinj.My.MyProject.Forms.frmAcerca.Visible)
     End Sub

@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>T1 up to the reader check, and the time arithmetic every job rests on.</summary>
+''' <summary>The start up to the reader check, and the time arithmetic every job rests on.</summary>
 Public Class StartTests
 
     ''' <summary>A device's telnet command line on a loopback port: what the client answered to the
