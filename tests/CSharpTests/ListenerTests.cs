@@ -79,7 +79,7 @@ namespace CSharpTests
                 Assert.False(Control<CheckBox>(f, "koodaus_tapa").Checked);
                 Assert.True(Control<RadioButton>(f, "vain_tagi").Checked);
             }
-            // E1/E2: ExTime found at the start gets the clock message, code 'I' in the upper word
+            // ExTime found at the start gets the clock message, code 'I' in the upper word
             string[] m = extime.Next().Split(' ');
             Assert.Equal("32893", m[0]);
             Assert.Equal((73u << 16).ToString(), m[1]);
