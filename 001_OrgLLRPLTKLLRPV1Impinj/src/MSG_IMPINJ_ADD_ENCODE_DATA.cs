@@ -95,10 +95,10 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             Util.AppendIntToBitArray((uint)this.msgType, 10, bitArray);
 
             // msg length and message ID
-            Util.AppendIntToBitArray(this.msgLen, (int)32, bitArray);
+            Util.AppendIntToBitArray(this.msgLen, 32, bitArray);
 
             // message ID
-            Util.AppendIntToBitArray(this.msgID, (int)32, bitArray);
+            Util.AppendIntToBitArray(this.msgID, 32, bitArray);
 
             // The 120-bit fixed header ends with the 8-bit subtype. The cache ID field follows
             // directly after it.
@@ -181,12 +181,12 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             }
 
 
-            msg_IMPINJ_ADD_ENCODE_DATA.msgLen = (uint)Util.CalculateVal(ref bit_array, ref cursor, (int)32);
-            msg_IMPINJ_ADD_ENCODE_DATA.msgID = (uint)Util.CalculateVal(ref bit_array, ref cursor, (int)32);
+            msg_IMPINJ_ADD_ENCODE_DATA.msgLen = (uint)Util.CalculateVal(ref bit_array, ref cursor, 32);
+            msg_IMPINJ_ADD_ENCODE_DATA.msgID = (uint)Util.CalculateVal(ref bit_array, ref cursor, 32);
             // The decoded vendor identifier and subtype replace the constructor's values
             // unchecked.
-            msg_IMPINJ_ADD_ENCODE_DATA.VendorID = (uint)Util.CalculateVal(ref bit_array, ref cursor, (int)32);
-            msg_IMPINJ_ADD_ENCODE_DATA.SubType = (byte)Util.CalculateVal(ref bit_array, ref cursor, (int)8);
+            msg_IMPINJ_ADD_ENCODE_DATA.VendorID = (uint)Util.CalculateVal(ref bit_array, ref cursor, 32);
+            msg_IMPINJ_ADD_ENCODE_DATA.SubType = (byte)Util.CalculateVal(ref bit_array, ref cursor, 8);
 
             // Unlike the type mismatch above, running past the length after the header throws
             // instead of returning null.

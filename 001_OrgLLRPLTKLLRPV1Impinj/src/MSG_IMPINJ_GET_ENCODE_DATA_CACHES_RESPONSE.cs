@@ -103,10 +103,10 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             Util.AppendIntToBitArray((uint)this.msgType, 10, bitArray);
 
             // msg length and message ID
-            Util.AppendIntToBitArray(this.msgLen, (int)32, bitArray);
+            Util.AppendIntToBitArray(this.msgLen, 32, bitArray);
 
             // message ID
-            Util.AppendIntToBitArray(this.msgID, (int)32, bitArray);
+            Util.AppendIntToBitArray(this.msgID, 32, bitArray);
 
             // The vendor identifier and subtype follow the 32-bit message ID. This gives a fixed
             // header of 16+32+32+32+8 = 120 bits, or 15 bytes.
@@ -192,12 +192,12 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
             }
 
 
-            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.msgLen = (uint)Util.CalculateVal(ref bit_array, ref cursor, (int)32);
-            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.msgID = (uint)Util.CalculateVal(ref bit_array, ref cursor, (int)32);
+            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.msgLen = (uint)Util.CalculateVal(ref bit_array, ref cursor, 32);
+            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.msgID = (uint)Util.CalculateVal(ref bit_array, ref cursor, 32);
             // These overwrite the constructor's vendor identifier and subtype with whatever the
             // frame carries; they are not checked against the expected values.
-            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.VendorID = (uint)Util.CalculateVal(ref bit_array, ref cursor, (int)32);
-            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.SubType = (byte)Util.CalculateVal(ref bit_array, ref cursor, (int)8);
+            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.VendorID = (uint)Util.CalculateVal(ref bit_array, ref cursor, 32);
+            msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.SubType = (byte)Util.CalculateVal(ref bit_array, ref cursor, 8);
 
             // The status parameter comes first; any null it returns is stored as is.
             msg_IMPINJ_GET_ENCODE_DATA_CACHES_RESPONSE.LLRPStatus = PARAM_LLRPStatus.FromBitArray(ref bit_array, ref cursor, length);

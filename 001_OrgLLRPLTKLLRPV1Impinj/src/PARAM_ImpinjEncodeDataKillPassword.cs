@@ -261,7 +261,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
          cursor += 6;
 
          //check its Type
-         typeId = (int) (UInt64) Util.CalculateVal(ref bit_array, ref  cursor, 10);
+         typeId = (int) Util.CalculateVal(ref bit_array, ref  cursor, 10);
          if (typeId != newParam.TypeID)
          {
             // Rewinding lets the caller try another decoder at the same position.
@@ -275,11 +275,11 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
          seconds_length = paramStart + (newParam.length*8);
 
          //check its vendor && more specific Type
-         UInt32 vendorId = (uint) (UInt64) Util.CalculateVal(
+         UInt32 vendorId = (uint) Util.CalculateVal(
                                                             ref bit_array,
                                                             ref  cursor,
                                                             32); //uint32
-         UInt32 ParameterSubtype = (uint) (UInt64) Util.CalculateVal(
+         UInt32 ParameterSubtype = (uint) Util.CalculateVal(
                                                                     ref bit_array,
                                                                     ref  cursor,
                                                                     32); //uint32

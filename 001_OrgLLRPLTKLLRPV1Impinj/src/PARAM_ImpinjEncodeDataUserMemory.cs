@@ -291,7 +291,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
          cursor += 6;
 
          //check its Type
-         typeId = (int) (UInt64) Util.CalculateVal(ref bit_array, ref  cursor, 10);
+         typeId = (int) Util.CalculateVal(ref bit_array, ref  cursor, 10);
          if (typeId != newParam.TypeID)
          {
             cursor = paramStart; // return the cursor to where it was when this function was called
@@ -304,11 +304,11 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
          seconds_length = paramStart + (newParam.length*8);
 
          //check its vendor && more specific Type
-         UInt32 vendorId = (uint) (UInt64) Util.CalculateVal(
+         UInt32 vendorId = (uint) Util.CalculateVal(
                                                             ref bit_array,
                                                             ref  cursor,
                                                             32); //uint32
-         UInt32 ParameterSubtype = (uint) (UInt64) Util.CalculateVal(
+         UInt32 ParameterSubtype = (uint) Util.CalculateVal(
                                                                     ref bit_array,
                                                                     ref  cursor,
                                                                     32); //uint32

@@ -205,7 +205,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
                 return null;
             }
             cursor += 6; // 6 reserved bits        
-            if ((int) (ulong) Util.CalculateVal(ref bit_array, ref cursor, 10) != decodedObject.TypeID)
+            if ((int) Util.CalculateVal(ref bit_array, ref cursor, 10) != decodedObject.TypeID)
             {
                 //this is a binary decoding mismatch
                 cursor = orgCursor;

@@ -358,7 +358,7 @@ public class PARAM_ImpinjTransitionSingleConfidence : PARAM_Custom
     PARAM_ImpinjTransitionSingleConfidence t_PARAM_ImpinjTransitionSingleConfidence =
       new PARAM_ImpinjTransitionSingleConfidence();
 
-    int cbit = 0; //start from 0 no matter how far into the stream
+    int typeId = 0;
 
     // The first bit marks TV encoding; this parameter only exists as TLV, so a TV parameter is not
     // this one.
@@ -370,9 +370,9 @@ public class PARAM_ImpinjTransitionSingleConfidence : PARAM_Custom
 
     cursor = cursor + 6; // skip 6 reserved bits
 
-    cbit = (int) (UInt64) Util.CalculateVal(
+    typeId = (int) Util.CalculateVal(
                      ref bit_array, ref cursor, 10);
-        if (cbit != t_PARAM_ImpinjTransitionSingleConfidence.TypeID)
+        if (typeId != t_PARAM_ImpinjTransitionSingleConfidence.TypeID)
         {
             // On a type, vendor or subtype mismatch the cursor goes back to where it started, so
             // the caller can try another decoder on the same bits.
@@ -389,9 +389,9 @@ public class PARAM_ImpinjTransitionSingleConfidence : PARAM_Custom
     ///lets get our fields...
 
     {
-	UInt32 mkVendorIdentifier = (UInt32) (UInt64)
+	UInt32 mkVendorIdentifier = (UInt32)
 	  Util.CalculateVal(ref bit_array, ref cursor, 32);
-	UInt32 mkParameterSubtype = (UInt32) (UInt64)
+	UInt32 mkParameterSubtype = (UInt32)
 	  Util.CalculateVal(ref bit_array, ref cursor, 32);
 
         if (t_PARAM_ImpinjTransitionSingleConfidence.VendorIdentifier

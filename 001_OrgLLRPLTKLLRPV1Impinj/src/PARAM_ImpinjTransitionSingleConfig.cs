@@ -258,7 +258,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
         {
           // Each field is a fixed 16-bit unsigned value, 2 bytes, read in declaration order: first
           // the tag age, then the update interval.
-          byteCount = (int)16/8;
+          byteCount = 16/8;
           len = (int)(byteCount*8);
           Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(UInt16), len);
           param_inst.TagAgeIntervalSeconds = (UInt16)obj;
@@ -269,7 +269,7 @@ namespace Org.LLRP.LTK.LLRPV1.Impinj
       {
         if (cursor <= length && cursor <= param_end)   // Make sure we didn't exit early
         {
-          byteCount = (int)16/8;
+          byteCount = 16/8;
           len = (int)(byteCount*8);
           Util.ConvertBitArrayToObj(ref bit_array, ref cursor, ref obj, typeof(UInt16), len);
           param_inst.UpdateIntervalSeconds = (UInt16)obj;

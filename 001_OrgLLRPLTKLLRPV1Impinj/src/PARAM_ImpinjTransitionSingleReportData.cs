@@ -390,7 +390,7 @@ public class PARAM_ImpinjTransitionSingleReportData : PARAM_Custom
     PARAM_ImpinjTransitionSingleReportData t_PARAM_ImpinjTransitionSingleReportData =
       new PARAM_ImpinjTransitionSingleReportData();
 
-    int cbit = 0; //start from 0 no matter how far into the stream
+    int typeId = 0;
 
     // A TV-encoded parameter cannot be this TLV type, so null is returned without moving the
     // cursor.
@@ -402,9 +402,9 @@ public class PARAM_ImpinjTransitionSingleReportData : PARAM_Custom
 
     cursor = cursor + 6; // skip 6 reserved bits
 
-    cbit = (int) (UInt64) Util.CalculateVal(
+    typeId = (int) Util.CalculateVal(
                      ref bit_array, ref cursor, 10);
-        if (cbit != t_PARAM_ImpinjTransitionSingleReportData.TypeID)
+        if (typeId != t_PARAM_ImpinjTransitionSingleReportData.TypeID)
         {
             // The cursor is restored so a different parameter decoder can read from the same
             // position.
@@ -421,9 +421,9 @@ public class PARAM_ImpinjTransitionSingleReportData : PARAM_Custom
     ///lets get our fields...
 
     {
-	UInt32 mkVendorIdentifier = (UInt32) (UInt64)
+	UInt32 mkVendorIdentifier = (UInt32)
 	  Util.CalculateVal(ref bit_array, ref cursor, 32);
-	UInt32 mkParameterSubtype = (UInt32) (UInt64)
+	UInt32 mkParameterSubtype = (UInt32)
 	  Util.CalculateVal(ref bit_array, ref cursor, 32);
 
         if (t_PARAM_ImpinjTransitionSingleReportData.VendorIdentifier
